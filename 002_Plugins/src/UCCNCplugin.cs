@@ -63,6 +63,15 @@ namespace Plugins
         }
 
         /// <summary>
+        /// This event is signaled when the plugin's settings are to be configured.
+        /// </summary>
+        public void Configure_event()
+        {
+            ConfigForm form = new ConfigForm(this);
+            form.ShowDialog();
+        }
+
+        /// <summary>
 		/// This event is signaled when the plugin is enabled.
 		///</summary>
         public void Startup_event()

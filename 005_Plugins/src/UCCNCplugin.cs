@@ -65,6 +65,12 @@ namespace Plugins
             return Properties;
         }
 
+        public void Configure_event()
+        {
+            ConfigForm form = new ConfigForm(this);
+            form.ShowDialog();
+        }
+
         public void Startup_event()
         {
             Thread.CurrentThread.CurrentUICulture = new CultureInfo("en-US", false);
