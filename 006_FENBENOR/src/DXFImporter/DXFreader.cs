@@ -1262,26 +1262,22 @@ namespace DXFImporter
                         //Max and Min value updating
                         if (FlattenedPoints[i].X > XMax)
                             XMax = FlattenedPoints[i].X;
-                        else
-                            if (FlattenedPoints[i].X < XMin)
-                                XMin = FlattenedPoints[i].X;
+                        if (FlattenedPoints[i].X < XMin)
+                            XMin = FlattenedPoints[i].X;
 
                         if (FlattenedPoints[i].Y > YMax)
                             YMax = FlattenedPoints[i].Y;
-                        else
-                            if (FlattenedPoints[i].Y < YMin)
-                                YMin = FlattenedPoints[i].Y;
+                        if (FlattenedPoints[i].Y < YMin)
+                            YMin = FlattenedPoints[i].Y;
                         if (FlattenedPoints[i+1].X > XMax)
                             XMax = FlattenedPoints[i+1].X;
-                        else
-                            if (FlattenedPoints[i+1].X < XMin)
-                                XMin = FlattenedPoints[i+1].X;
+                        if (FlattenedPoints[i+1].X < XMin)
+                            XMin = FlattenedPoints[i+1].X;
 
                         if (FlattenedPoints[i+1].Y > YMax)
                             YMax = FlattenedPoints[i+1].Y;
-                        else
-                            if (FlattenedPoints[i+1].Y < YMin)
-                                YMin = FlattenedPoints[i+1].Y;
+                        if (FlattenedPoints[i+1].Y < YMin)
+                            YMin = FlattenedPoints[i+1].Y;
                     }
 
                 }

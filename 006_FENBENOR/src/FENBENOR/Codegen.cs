@@ -358,11 +358,12 @@ namespace FENBENOR
                     tmp1 = tmp1 / mainform.cif.readme.mscale - (mainform.cif.originX / (double)mainform.cif.readme.mscale);
                     double tmp2 = drillpoints[i].Y;
                     tmp2 = tmp2 / mainform.cif.readme.mscale - (mainform.cif.originY / (double)mainform.cif.readme.mscale);
-                    double gotox = tmp1 - (double)drillpoints[i].radius / (double)mainform.cif.readme.mscale;
+                    double IDistance = (double)((double)(drillpoints[i].radius * 2) / (double)mainform.cif.readme.mscale - (double)tooldia) / 2;
+                    // The helix starts I left of the hole's centre, so the arcs are centred on it.
+                    double gotox = tmp1 - IDistance;
                     gotox = rnd(gotox);
                     double gotoy = tmp2;
                     gotoy = rnd(gotoy);
-                    double IDistance = (double)((double)(drillpoints[i].radius * 2) / (double)mainform.cif.readme.mscale - (double)tooldia) / 2;
                     // Depth is tracked as decimal so repeated subtraction lands exactly on
                     // cutdepth.
                     decimal Zheight = (decimal)startdepth;

@@ -137,6 +137,7 @@ namespace FENBENOR
         }
         public void sendimage()
         {
+            mainform.pb4.Image = bmp1;
         }
         public void drawclosedpath(List<List<IntPoint>> outpolys, Color linecol, float linewidth, float Zoomin)
         {
