@@ -1,6 +1,7 @@
 // Stand-in for the CNC control host's motion controller interface (UC100). It moves nothing: the
-// jog and laser calls print one line with their arguments and return 0, and GetDebugData returns
-// the ten values that the host stand-in's "debug" command sets.
+// jog and laser calls print one line with their arguments and return 0, the laser picture is kept
+// as received, and GetDebugData returns the ten values that the host stand-in's "debug" command
+// sets.
 using System;
 using System.Linq;
 
@@ -21,9 +22,12 @@ namespace UCCNC
         }
 
         public static double[] DebugData = new double[10];
+        /// <summary>The brightness rows of the picture last received.</summary>
+        public static byte[][] Picture;
 
         public static int SetPictureData(LaserPictureData data, byte[][] BrightnessDataInput)
         {
+            Picture = BrightnessDataInput;
             long sum = BrightnessDataInput.Sum(row => row.Sum(b => (long)b));
             Executer.Say("SetPictureData mode " + data.LaserMode + " start " + data.StartPosX + " " + data.StartPosY + " feed " + data.Feed
                 + " point " + data.PointXsize + " " + data.PointYsize + " array " + data.ArrayXsize + " " + data.ArrayYsize + " brightness " + sum);
