@@ -151,9 +151,10 @@ Public Class UCCNCplugin
 
             Dim sw As StreamWriter
             ' The result goes through a .tmp file next to the source, so TextBox1 gets the CRLF
-            ' breaks from WriteLine that OpenFile and transfer split on. The folder must be
-            ' writable.
+            ' breaks from WriteLine that OpenFile and transfer split on, on every platform. The
+            ' folder must be writable.
             sw = New StreamWriter(Trim(filenaam & ".tmp"))
+            sw.NewLine = vbCrLf
 
             ' Splitting on LF handles both LF and CRLF files; the CR left behind is removed below.
             For Each src As String In myform.TextBox1.Text.Split(vbLf)
