@@ -50,7 +50,7 @@ namespace Host
                 Load(Path.GetFileName(file));
         }
 
-        public void Loop() { foreach (Entry e in Plugins.Values.ToList()) e.Loop_event(); }
+        public void Loop() { foreach (Entry e in Plugins.Values) e.Loop_event(); }
 
         public void Shutdown() { foreach (Entry e in Plugins.Values) e.Shutdown_event(); }
 
@@ -58,7 +58,7 @@ namespace Host
         public override void Callbutton(int buttonnumber)
         {
             base.Callbutton(buttonnumber);
-            foreach (Entry e in Plugins.Values.ToList()) e.Buttonpress_event(buttonnumber, true);
+            foreach (Entry e in Plugins.Values) e.Buttonpress_event(buttonnumber, true);
         }
 
         public override int Showplugin(string pluginfilename) { return Plugins.ContainsKey(pluginfilename) ? Plugins[pluginfilename].Showup_event() : -1; }
