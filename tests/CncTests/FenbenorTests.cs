@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using System.Windows.Forms;
 using FENBENOR;
 using Xunit;
@@ -133,12 +134,20 @@ public class FenbenorTests
         {
             f.Set("Tooldia", 2);
             f.Set("Overlap", 50);
-            List<double[]> points = Fenbenor.Points(f.Generate("CUT", 3));
+            string climb = f.Generate("CUT", 3);
+            List<double[]> points = Fenbenor.Points(climb);
             Assert.All(points, p => Assert.InRange(p[0], 11, 59));
             Assert.All(points, p => Assert.InRange(p[1], 11, 39));
             // Passes one tool radius apart reach the middle, Y 25, within a radius.
             Assert.Contains(points, p => Math.Abs(p[1] - 25) <= 1);
             int passes = f.form.cif.polylist.Sum(g => g.Count);
+            // Conventional clears the same area: every pass shrinks the outline. It runs on its own
+            // thread, so that a pocket whose outline grows for ever fails the test instead of hanging it.
+            string conventional = null;
+            Thread run = new Thread(() => { using (Fenbenor g = Opened()) { g.Set("Tooldia", 2); g.Set("Overlap", 50); conventional = g.Generate("CUT", 3, 1); } }) { IsBackground = true };
+            run.Start();
+            Assert.True(run.Join(60000), "The Conventional pocket did not finish");
+            Assert.Equal(climb, conventional);
             f.Set("Overlap", 0);
             f.Generate("CUT", 3);
             Assert.True(f.form.cif.polylist.Sum(g => g.Count) < passes);

@@ -164,7 +164,7 @@ namespace FENBENOR
                     // With radius 3000 and overlap 40 the stepover is 2·3000·0.6 = 3600. The loop
                     // ends when an offset leaves no polygons; a stepover of zero or less, from an
                     // overlap of 100 or more, would never shrink the area.
-                    cutpoly = process.offsetpath(cutpoly, -k);
+                    cutpoly = process.offsetpath(cutpoly, -Math.Abs(k));
                     int cutpolysize = cutpoly.Count;
                   
                     
