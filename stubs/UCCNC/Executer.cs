@@ -131,7 +131,7 @@ namespace UCCNC
         /// The profile is an INI file beside the host (or the test assembly), named after LS.Getprofilename(), read
         /// anew on each call so that a value written in one run is there in the next.
         /// </summary>
-        string Profilefile() { return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, mainform.LS.Getprofilename() + ".pro"); }
+        public string Profilefile() { return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, mainform.LS.Getprofilename() + ".pro"); }
 
         public string Readkey(string section, string key, string defaultvalue)
         {

@@ -68,10 +68,11 @@ public sealed class Fenbenor : IDisposable
 
 public class FenbenorTests
 {
-    static Fenbenor Opened(string file = null)
+    /// <summary>The window with the sample open, or with a drawing of the given entities.</summary>
+    static Fenbenor Opened(params string[] entities)
     {
         Fenbenor f = new Fenbenor();
-        f.form.Loaddxf(file ?? Fenbenor.Sample);
+        f.form.Loaddxf(entities.Length == 0 ? Fenbenor.Sample : f.Drawing(entities));
         return f;
     }
 
@@ -113,7 +114,7 @@ public class FenbenorTests
     [Fact]
     public void A_frame_keeps_its_hole_whatever_direction_its_outlines_were_traced()
     {
-        using (Fenbenor f = Opened(new Fenbenor().Drawing(Fenbenor.Rectangle(0, 0, 40, 40), Fenbenor.Rectangle(10, 10, 30, 30))))
+        using (Fenbenor f = Opened(Fenbenor.Rectangle(0, 0, 40, 40), Fenbenor.Rectangle(10, 10, 30, 30)))
         {
             f.Set("Tooldia", 2);
             f.Set("Cutdepth", -1);
@@ -210,7 +211,7 @@ public class FenbenorTests
     [Fact]
     public void A_single_line_sets_both_bounds_of_the_extents()
     {
-        using (Fenbenor f = Opened(new Fenbenor().Drawing(Fenbenor.Line(0, 5, 10, 5))))
+        using (Fenbenor f = Opened(Fenbenor.Line(0, 5, 10, 5)))
         {
             Assert.Equal(0, f.form.cif.readme.XMin);
             Assert.Equal(100000, f.form.cif.readme.XMax);

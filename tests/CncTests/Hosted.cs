@@ -28,8 +28,6 @@ public sealed class Hosted : IDisposable
 
     public string Printed { get { lock (printed) return output.ToString(); } }
 
-    public string Profilefile { get { return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, host.mainform.LS.Getprofilename() + ".pro"); } }
-
     /// <summary>
     /// Get_event takes a file relative to Application.StartupPath + "/Plugins/", which under the
     /// test runner is not the host's folder, so the built plug-in is named relative to it. Mono
@@ -92,6 +90,6 @@ public sealed class Hosted : IDisposable
     {
         host.Shutdown();
         Console.SetOut(stdout);
-        File.Delete(Profilefile);
+        File.Delete(host.Profilefile());
     }
 }
