@@ -72,6 +72,7 @@ namespace Plugininterface
                        if (objType.Name == "UCCNCplugin")
                        {
                            Plugproperties.plugintype = objType;
+                           Plugproperties.pluginfilename = pluginfilename;
                            // The plugin type must have a public parameterless constructor.
                            // Otherwise CreateInstance throws and the whole load reports false.
                            Plugproperties.plugininstance = Activator.CreateInstance(objType);

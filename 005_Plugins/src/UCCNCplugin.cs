@@ -224,8 +224,11 @@ namespace Plugins
             // records nothing.
             if (movingtotop) return;
 
-            if (stopping) return;
-            stopping = true;
+            lock (this)
+            {
+                if (stopping) return;
+                stopping = true;
+            }
 
             // The code waits for LED 54 to go off and then for all motion to end, so the stored
             // values are where the axes stopped.
@@ -247,12 +250,20 @@ namespace Plugins
             Lastposition.Z = UC.GetZpos();
             Lastposition.A = UC.GetApos();
 
-            myform.label1.Text = "X:" + Math.Round(Lastposition.X,6);
-            myform.label2.Text = "Y:" + Math.Round(Lastposition.Y, 6);
-            myform.label3.Text = "Z:" + Math.Round(Lastposition.Z, 6);
-            myform.label4.Text = "A:" + Math.Round(Lastposition.A, 6);
+            // The form's controls are set on the GUI thread. A closed form is left as it is.
+            try
+            {
+                myform.Invoke((MethodInvoker)delegate
+                {
+                    myform.label1.Text = "X:" + Math.Round(Lastposition.X,6);
+                    myform.label2.Text = "Y:" + Math.Round(Lastposition.Y, 6);
+                    myform.label3.Text = "Z:" + Math.Round(Lastposition.Z, 6);
+                    myform.label4.Text = "A:" + Math.Round(Lastposition.A, 6);
 
-            myform.pictureBox1.BackColor = Color.Red;
+                    myform.pictureBox1.BackColor = Color.Red;
+                });
+            }
+            catch (Exception e) { }
             movingtotop = true;
 
             // -2 is also the fallback when the textbox does not hold a number.
@@ -270,7 +281,11 @@ namespace Plugins
               // For example: "G53 G0 Z-2".
               UC.Codesync("G53 G0 Z"+Zplungeval);
               Thread.Sleep(100);
-              myform.pictureBox1.BackColor = Color.Black;
+              try
+              {
+                  myform.Invoke((MethodInvoker)delegate { myform.pictureBox1.BackColor = Color.Black; });
+              }
+              catch (Exception e) { }
             movingtotop = false;
       
             stopping = false;

@@ -13,6 +13,7 @@ public class PlugininterfaceTests
             Assert.Equal("Debugger", entry.Plugproperties.pluginname);
             Assert.Equal("1.0001", entry.Plugproperties.pluginversion);
             Assert.Equal("ValbeFen Kft.", entry.Plugproperties.author);
+            Assert.Equal(Hosted.Pluginfile("Debugger.dll"), entry.Plugproperties.pluginfilename);
 
             Assert.False(new Entry().Get_event(Hosted.Pluginfile("Missing.dll"), h.host));
         }

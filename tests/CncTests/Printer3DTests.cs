@@ -19,8 +19,11 @@ public class Printer3DTests
         using (Hosted h = new Hosted())
         {
             Form form = Printerform(h.Load("Printer3D.dll"));
+            bool offthread = false;
+            Hosted.Control<Label>(form, "label1").TextChanged += (s, e) => offthread |= form.InvokeRequired;
             Stopjog(h);
             Assert.True(h.Waitfor("Codesync G53 G0 Z-2"));
+            Assert.False(offthread, "The stop thread set the form's labels off the GUI thread");
             Assert.Equal("X:1", Hosted.Control<Label>(form, "label1").Text);
             Assert.Equal("A:4", Hosted.Control<Label>(form, "label4").Text);
         }
