@@ -170,6 +170,12 @@ public class FenbenorTests
             // Hole radius 4, tool radius 1.5: the helix runs 2.5 from the centre at X35.
             Assert.Contains("G0 X32.5 Y 25\nG0 Z0\nG03 X32.5 Y 25 I2.5 J0 Z-1\nG03 X32.5 Y 25 I2.5 J0 Z-2\nG03 X32.5 Y 25 I2.5 J0 Z-2\n", f.Generate("DRILL", 2));
         }
+        // A depth shorter than one step is cut in one turn. Its own thread fails the test instead of hanging it.
+        string shallow = null;
+        Thread run = new Thread(() => { using (Fenbenor g = Opened()) { g.Set("Startdepth", -1); g.Set("Cutdepth", -1.5m); shallow = g.Generate("DRILL", 2); } }) { IsBackground = true };
+        run.Start();
+        Assert.True(run.Join(60000), "The spiral drill did not finish");
+        Assert.Contains("G0 Z-1\nG03 X32.5 Y 25 I2.5 J0 Z-1.5\nG03 X32.5 Y 25 I2.5 J0 Z-1.5\nG0 Z5\n", shallow);
     }
 
     [Fact]
@@ -205,6 +211,68 @@ public class FenbenorTests
             Assert.Equal(253, saved.Length);
             Assert.Equal("M5 M30", saved[250]);
             Assert.Equal("(Unlicensed software limit reached at line250.)", saved[251]);
+        }
+    }
+
+    [Fact]
+    public void Under_a_comma_culture_a_dotted_layer_is_read_and_the_code_keeps_dots()
+    {
+        CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+        Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+        try
+        {
+            using (Fenbenor f = new Fenbenor())
+            {
+                string file = f.Drawing(Fenbenor.Rectangle(0.5, 0.5, 20.5, 10.5));
+                File.WriteAllText(file, File.ReadAllText(file).Replace("\nL\n", "\nL.1\n"));
+                f.form.Loaddxf(file);
+                f.Set("Tooldia", 2);
+                Assert.Contains("G1 X19.5 Y9.5\nG1 X1.5 Y9.5\n", f.Generate("L.1", 0));
+            }
+        }
+        finally
+        {
+            Thread.CurrentThread.CurrentCulture = culture;
+        }
+    }
+
+    [Fact]
+    public void Each_entity_is_read_whole_and_on_its_own()
+    {
+        using (Fenbenor f = Opened(
+            // Group 70 = 129: closed, with linetype generation.
+            Fenbenor.Rectangle(0, 0, 20, 10).Replace("|70|1|", "|70|129|"),
+            "0|CIRCLE|8|L|10|30.0|20|5.0|30|0.0|40|3.0|", Fenbenor.Line(40, 0, 50, 0),
+            // A circular arc of 30 degrees is no hole.
+            "0|ELLIPSE|8|L|10|60.0|20|5.0|30|0.0|11|4.0|21|0.0|31|0.0|40|1.0|41|0.0|42|0.5236|",
+            // A TEXT at 30 degrees, without the optional group 51, then a line and an arc.
+            "0|TEXT|8|L|10|0.0|20|20.0|30|0.0|40|5.0|1|AB|50|30.0|", Fenbenor.Line(0, 40, 10, 40),
+            "0|ARC|8|L|10|80.0|20|5.0|30|0.0|40|2.0|50|0.0|51|90.0|",
+            // A long MTEXT comes in a group 3 chunk and the group 1 rest.
+            "0|MTEXT|8|L|10|0.0|20|60.0|30|0.0|40|5.0|3|WWWWWWWW|1|W|44|1.0|"))
+        {
+            Clayerdata layer = f.form.cif.Layersdata[0];
+            // The rectangle and the circle are outlines; the lines stay open.
+            Assert.Equal(2, layer.Closedpoly.Count(p => p.All(pt => pt.Y <= 100000)));
+            Assert.Contains(layer.Openlayer.line, l => l.X1 == 400000 && l.X2 == 500000);
+            Assert.Contains(layer.Openlayer.line, l => l.Y1 == 400000 && l.Y2 == 400000);
+            Assert.Single(f.form.cif.readme.drillpoints[0]);
+            // The text runs up and right from its insertion point at Y 20.
+            var text = f.form.cif.readme.Layersum[0].line.Where(l => l.Y1 > 105000 && l.Y1 < 390000 && l.X1 < 150000).ToList();
+            Assert.NotEmpty(text);
+            Assert.All(text, l => Assert.True(l.Y1 >= 199000 && l.X1 >= -1000, l.X1 + " " + l.Y1));
+            Assert.True(f.form.cif.readme.Layersum[0].line.Where(l => l.Y1 > 500000).Max(l => l.X1) > 200000);
+        }
+    }
+
+    [Fact]
+    public void A_drawing_smaller_than_the_preview_is_scaled_up_to_fill_it()
+    {
+        using (Fenbenor f = Opened(Fenbenor.Rectangle(0, 0, 0.02, 0.01)))
+        {
+            f.Generate("L", 1);
+            System.Drawing.Bitmap preview = (System.Drawing.Bitmap)f.form.pb4.Image;
+            Assert.NotEqual(System.Drawing.Color.White.ToArgb(), preview.GetPixel(preview.Width / 2, preview.Height / 2).ToArgb());
         }
     }
 

@@ -87,6 +87,8 @@ namespace DXFImporter
         public bool onCanvas;
         private polyline thePolyLine;
         private FileInfo theSourceFile;
+        /// <summary>The type name of the entity that a text module reached, for the main loop.</summary>
+        private string heldline2;
 
         public DXFreader()
         {
@@ -129,6 +131,8 @@ namespace DXFImporter
             do
             {
                 line = theReader.ReadLine();
+                if (line == null)
+                    break;
                 if (line.Contains("AcDbLayerTableRecord"))
                 {
                     line = theReader.ReadLine();
@@ -178,7 +182,7 @@ namespace DXFImporter
                 catch (FileNotFoundException ex)
                 {
                     MessageBox.Show(ex.FileName.ToString() + " cannot be found");
-
+                    break;
                 }
                 catch
                 {
@@ -189,7 +193,8 @@ namespace DXFImporter
                 // The pair tested here was read at the end of the previous pass. A module reads
                 // its entity's pairs up to its final code. Pairs it leaves are read back here and
                 // fall through, including the rest of an entity on another layer after group 8.
-                // Only a "0" code followed by a known name starts a module.
+                // Only a "0" code followed by a known name starts a module. The loop also ends at
+                // the end of a file without an EOF pair.
                 do
                 {
                     count++;
@@ -215,19 +220,27 @@ namespace DXFImporter
                     }
                     else if (line1 == "0" && line2 == "MTEXT")
                     {
-                        StringModule(theReader);
+                        StringModule(theReader, true);
                     }
                     else if (line1 == "0" && line2 == "TEXT")
                     {
-                        StringModule(theReader);
+                        StringModule(theReader, false);
                     }
                     else if (line1 == "0" && line2 == "STYLE")
                     {
                         StyleModule(theReader);
                     }
 
-                    GetLineCouple(theReader, out line1, out line2);
-                } while (line2 != "EOF");
+                    // A text read up to the next entity hands its "0" pair back here.
+                    if (heldline2 == null)
+                        GetLineCouple(theReader, out line1, out line2);
+                    else
+                    {
+                        line1 = "0";
+                        line2 = heldline2;
+                        heldline2 = null;
+                    }
+                } while (line2 != "EOF" && line2 != null);
 
                 theReader.DiscardBufferedData();
                 theSourceFile = null;
@@ -264,10 +277,14 @@ namespace DXFImporter
                     line1 = line1.Replace('.', decimalSeparator[0]);
                 }
                 line2 = theReader.ReadLine();
+                int groupcode;
                 if (line2 != null)
                 {
                     line2 = line2.Trim();
-                    line2 = line2.Replace('.', decimalSeparator[0]);
+                    // Only numbers take the culture's separator: the names and texts read here
+                    // (codes below 10, and 1000) keep their dots.
+                    if (int.TryParse(line1, out groupcode) && groupcode >= 10 && groupcode < 1000)
+                        line2 = line2.Replace('.', decimalSeparator[0]);
                 }
         }
         /// <summary>
@@ -389,7 +406,7 @@ namespace DXFImporter
         /// formatted run with Drawstring. It then rotates the result and adds it to worklayer. All
         /// run state is reset first.
         /// </summary>
-        void StringModule(StreamReader reader)
+        void StringModule(StreamReader reader, bool mtext)
         {
             
             string templayername = Getlayername(reader);
@@ -419,15 +436,21 @@ namespace DXFImporter
             List<string> chararray=new List<string>();
 
                 #region tryloop
-                // Reading stops after group 44 or 51. Later codes of the entity go back to the
-                // main loop.
+                // Reading stops after group 44 or 51, or at the next entity when neither is there.
+                // Later codes of the entity go back to the main loop.
+                string chunks = "";
                 do
                 {
                     GetLineCouple(reader, out line1, out line2);
                     
+                    if (line1 == "3")
+                    {
+                        // A long MTEXT comes in group 3 chunks before its last part in group 1.
+                        chunks += line2;
+                    }
                     if (line1 == "1")
                     {
-                        text = line2;
+                        text = chunks + line2;
                     }
                     if (line1 == "10")
                     {
@@ -446,7 +469,8 @@ namespace DXFImporter
                     {
                         ts.spacing = System.Convert.ToDouble(line2);
                     }
-                    if (line1 == "11")
+                    // In a TEXT, 11 and 21 are its alignment point, not a direction.
+                    if (line1 == "11" && mtext)
                     {
                         //mtext absolute x-axis and y-axis points
                         ts.rotangleXcomponent = Convert.ToDouble(line2);
@@ -454,21 +478,23 @@ namespace DXFImporter
                         // whichever comes last in the entity sets the rotation.
                         ts.rotationangle = null;
                     }
-                    if (line1 == "21")
+                    if (line1 == "21" && mtext)
                     {
                         ts.rotangleYcomponent = Convert.ToDouble(line2);
                         ts.rotationangle = null;
                     }
                     if (line1 == "50")
                     {
-                        //text angle
-                        ts.rotationangle =  Convert.ToDouble(line2) * 180 / Math.PI;
+                        //text angle, in degrees for a TEXT and in radians for an MTEXT
+                        ts.rotationangle = mtext ? Convert.ToDouble(line2) * 180 / Math.PI : Convert.ToDouble(line2);
                         ts.rotangleXcomponent = null;
                         ts.rotangleYcomponent = null;
                     }
 
 
-                } while (line1 != "44" && line1 != "51");
+                } while (line1 != "44" && line1 != "51" && line1 != "0");
+                if (line1 == "0")
+                    heldline2 = line2;
                 #endregion
                 List<string> textarray = new List<string>();
                 #region parse
@@ -918,7 +944,7 @@ namespace DXFImporter
                 {
                     // A vertex is stored when its group 20 arrives, so each 10 must come before
                     // its 20. Reading ends when the count from group 90 is reached. For example, 3
-                    // vertices give two segments, plus a closing one when the flag is 1.
+                    // vertices give two segments, plus a closing one when the closed bit is set.
                     lwy = System.Math.Round(Convert.ToDouble(line2), pprec);
                     xs.Add((int)(lwx * mscale));
                     ys.Add((int)(lwy * mscale));
@@ -941,8 +967,8 @@ namespace DXFImporter
                 worklayer.CloseAllFigures();
 
             }
-            // Only a group 70 value of exactly 1 adds the closing segment.
-            if (closedflag == 1)
+            // Bit 1 of group 70 (closed) adds the closing segment.
+            if ((closedflag & 1) == 1)
             {
                 if (worklayer.PathPoints[worklayer.PathPoints.Length - 1].X != worklayer.PathPoints[startlinex].X ||
                     worklayer.PathPoints[worklayer.PathPoints.Length - 1].Y != worklayer.PathPoints[startlinex].Y)
@@ -999,6 +1025,8 @@ namespace DXFImporter
             // at (15000, 25000) of side 10000. Every circle on the layer is also kept as a drill
             // candidate.
             worklayer.AddArc((int)(x1 - rad), (int)(y1 - rad), (int)(2 * rad), (int)(2 * rad), 0, 360);
+            // Closed, so that the next line or arc does not join it.
+            worklayer.CloseFigure();
             drillpoints[layernum].Add(new Drilldatas((int)x1, (int)y1, (int)rad));
 
 
@@ -1212,9 +1240,9 @@ namespace DXFImporter
 
             gp1.Transform(trans);
             worklayer.AddPath(gp1, false);
-            // An ellipse with ratio exactly 1 and a sweep above 6.27 is also a drill candidate,
-            // with its half-width as radius.
-            if (ratio == 1 && Math.Abs(t2) > 6.27)
+            // An ellipse with ratio exactly 1 and a sweep above 6.27 radians (t2 is in degrees)
+            // is also a drill candidate, with its half-width as radius.
+            if (ratio == 1 && Math.Abs(t2) * Math.PI / 180 > 6.27)
             {
                 drillpoints[layernum].Add(new Drilldatas((int)x, (int)y, (int)minor));
             }

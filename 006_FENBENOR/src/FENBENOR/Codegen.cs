@@ -335,11 +335,16 @@ namespace FENBENOR
             code += "M3 S" + spindlespeed + Environment.NewLine;
             int sleptcounter = 0;
             // Rounds the step so the depth divides evenly: count = whole steps that fit, then step
-            // = depth / count, e.g. start 0, cut -3, step 1.2 gives count 2 and step 1.5.
+            // = depth / count, e.g. start 0, cut -3, step 1.2 gives count 2 and step 1.5. A depth
+            // less than one step is cut in one step.
             decimal maxdepth = (decimal)(int)((startdepth - cutdepth) / (double)depthperpass);
             if (maxdepth != (decimal)0)
             {
                 maxdepth = (decimal)(startdepth - cutdepth) / maxdepth;
+            }
+            else
+            {
+                maxdepth = (decimal)(startdepth - cutdepth);
             }
             code += "G0 Z" + safeZ + Environment.NewLine;
             for (int i = 0; i < drillpoints.Count; i++)

@@ -1,5 +1,7 @@
 using System;
 using System.Drawing;
+using System.Globalization;
+using System.Threading;
 using System.Windows.Forms;
 
 namespace FENBENOR
@@ -69,50 +71,60 @@ namespace FENBENOR
             double spindle = (double)Spindleinput.Value;
             int operation = Operationcombobox.SelectedIndex;
 
-            codegen.mainform = this;
-            draw2D screen = new draw2D();
-            screen.mainform = this;
-            DXFImporter.DXFreader reader = cif.readme;
-            float thin = reader.mscale / 10f;
-            float toolwidth = (float)(tooldia * reader.mscale / 2);
-            screen.initscreen((int)reader.XMin, (int)reader.XMax, (int)reader.YMin, (int)reader.YMax);
-            Clayerdata layer = cif.Layersdata[layerindex];
-            screen.drawclosedpath(layer.Closedpoly, Color.Black, thin, cif.zoom);
-            screen.drawopenpath(layer.Openlayer, 0, Color.Black, 1, cif.zoom);
+            // G-code takes a dot as its decimal separator, whatever the user's culture.
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+            try
+            {
+                codegen.mainform = this;
+                draw2D screen = new draw2D();
+                screen.mainform = this;
+                DXFImporter.DXFreader reader = cif.readme;
+                float thin = reader.mscale / 10f;
+                float toolwidth = (float)(tooldia * reader.mscale / 2);
+                screen.initscreen((int)reader.XMin, (int)reader.XMax, (int)reader.YMin, (int)reader.YMax);
+                Clayerdata layer = cif.Layersdata[layerindex];
+                screen.drawclosedpath(layer.Closedpoly, Color.Black, thin, cif.zoom);
+                screen.drawopenpath(layer.Openlayer, 0, Color.Black, 1, cif.zoom);
 
-            if (operation == 0 || operation == 1)
-            {
-                if (operation == 0) cif.createcut(); else cif.createonlinecut();
-                codegen.Createcode(cif.cutpolyarray, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle, operation);
-                screen.drawclosedpath(cif.cutpoly, Color.FromArgb(128, Color.Blue), toolwidth, cif.zoom);
-                screen.drawconnections(cif.cutpoly, Color.Red, thin, cif.zoom);
-            }
-            else if (operation == 3)
-            {
-                cif.createpocket();
-                codegen.Createcode(cif.polylist, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle, operation);
-                foreach (var pocket in cif.polylist)
+                if (operation == 0 || operation == 1)
                 {
-                    screen.drawclosedpath(pocket, Color.FromArgb(128, Color.Blue), toolwidth, cif.zoom);
+                    if (operation == 0) cif.createcut(); else cif.createonlinecut();
+                    codegen.Createcode(cif.cutpolyarray, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle, operation);
+                    screen.drawclosedpath(cif.cutpoly, Color.FromArgb(128, Color.Blue), toolwidth, cif.zoom);
+                    screen.drawconnections(cif.cutpoly, Color.Red, thin, cif.zoom);
                 }
-                screen.drawpocketconnections(cif.polylist, Color.Red, thin, cif.zoom);
-            }
-            else
-            {
-                var drills = reader.drillpoints[layerindex];
-                if (operation == 4)
+                else if (operation == 3)
                 {
-                    codegen.Createdrillcode(drills, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle);
-                    screen.drawdrills(drills, Color.Blue, (float)(tooldia * reader.mscale), cif.zoom);
+                    cif.createpocket();
+                    codegen.Createcode(cif.polylist, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle, operation);
+                    foreach (var pocket in cif.polylist)
+                    {
+                        screen.drawclosedpath(pocket, Color.FromArgb(128, Color.Blue), toolwidth, cif.zoom);
+                    }
+                    screen.drawpocketconnections(cif.polylist, Color.Red, thin, cif.zoom);
                 }
                 else
                 {
-                    codegen.Createspiraldrillcode(drills, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle, tooldia);
-                    screen.drawspiraldrills(drills, Color.Blue, (float)(tooldia * reader.mscale), cif.zoom);
+                    var drills = reader.drillpoints[layerindex];
+                    if (operation == 4)
+                    {
+                        codegen.Createdrillcode(drills, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle);
+                        screen.drawdrills(drills, Color.Blue, (float)(tooldia * reader.mscale), cif.zoom);
+                    }
+                    else
+                    {
+                        codegen.Createspiraldrillcode(drills, startdepth, cutdepth, depthperpass, safeZ, feed, plunge, spindle, tooldia);
+                        screen.drawspiraldrills(drills, Color.Blue, (float)(tooldia * reader.mscale), cif.zoom);
+                    }
                 }
+                screen.drawruler(Color.Green, 1, thin, cif.zoom, reader.XMin, reader.YMin, reader.XMax, reader.YMax);
+                screen.sendimage();
             }
-            screen.drawruler(Color.Green, 1, thin, cif.zoom, reader.XMin, reader.YMin, reader.XMax, reader.YMax);
-            screen.sendimage();
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
         }
 
         private void Savebutton_Click(object sender, EventArgs e)

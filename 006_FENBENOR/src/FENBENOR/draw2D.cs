@@ -31,8 +31,9 @@ namespace FENBENOR
             screensizeX = mainform.pb4.Width;
             screensizeY = mainform.pb4.Height;
             bmp1 = new Bitmap(screensizeX, screensizeY, System.Drawing.Imaging.PixelFormat.Format32bppPArgb);
-            Graphics gtmep = Graphics.FromImage(bmp1);
-            gtmep.FillRectangle(new SolidBrush(Color.White), 0, 0, bmp1.Width, bmp1.Height);
+            using (Graphics gtmep = Graphics.FromImage(bmp1))
+            using (SolidBrush white = new SolidBrush(Color.White))
+                gtmep.FillRectangle(white, 0, 0, bmp1.Width, bmp1.Height);
             this.minX = minX;
             this.maxX = maxX;
             this.minY = minY;
@@ -137,7 +138,10 @@ namespace FENBENOR
         }
         public void sendimage()
         {
+            Image shown = mainform.pb4.Image;
             mainform.pb4.Image = bmp1;
+            if (shown != null && shown != bmp1)
+                shown.Dispose();
         }
         public void drawclosedpath(List<List<IntPoint>> outpolys, Color linecol, float linewidth, float Zoomin)
         {
@@ -148,11 +152,8 @@ namespace FENBENOR
             int screenY = screensizeY - 2;
             int xlength = Math.Abs(maxX - minX);
             int ylength = Math.Abs(maxY - minY);
-            // xlength and screenX are both ints, so this is integer division and the fraction is
-            // lost before the float store; 1000 units over 498 pixels gives 2, not 2.008.
-            // drawopenpath uses float lengths and so gets a slightly different scale.
-            float xrat = xlength / screenX;
-            float yrat = ylength / screenY;
+            float xrat = (float)xlength / screenX;
+            float yrat = (float)ylength / screenY;
             float placex = 0;
             float placey = 0;
             float temprat = 1;
@@ -246,8 +247,8 @@ namespace FENBENOR
             int screenY = screensizeY - 2;
             int xlength = Math.Abs(maxX - minX);
             int ylength = Math.Abs(maxY - minY);
-            float xrat = xlength / screenX;
-            float yrat = ylength / screenY;
+            float xrat = (float)xlength / screenX;
+            float yrat = (float)ylength / screenY;
             float placex = 0;
             float placey = 0;
             float temprat = 1;
@@ -321,8 +322,8 @@ namespace FENBENOR
             int screenY = screensizeY - 2;
             int xlength = Math.Abs(maxX - minX);
             int ylength = Math.Abs(maxY - minY);
-            float xrat = xlength / screenX;
-            float yrat = ylength / screenY;
+            float xrat = (float)xlength / screenX;
+            float yrat = (float)ylength / screenY;
             float placex = 0;
             float placey = 0;
             float temprat = 1;
@@ -390,8 +391,8 @@ namespace FENBENOR
             int screenY = screensizeY - 2;
             int xlength = Math.Abs(maxX - minX);
             int ylength = Math.Abs(maxY - minY);
-            float xrat = xlength / screenX;
-            float yrat = ylength / screenY;
+            float xrat = (float)xlength / screenX;
+            float yrat = (float)ylength / screenY;
             float placex = 0;
             float placey = 0;
             float temprat = 1;
@@ -492,8 +493,8 @@ namespace FENBENOR
             int screenY = screensizeY - 2;
             int xlength = Math.Abs(maxX - minX);
             int ylength = Math.Abs(maxY - minY);
-            float xrat = xlength / screenX;
-            float yrat = ylength / screenY;
+            float xrat = (float)xlength / screenX;
+            float yrat = (float)ylength / screenY;
             float placex = 0;
             float placey = 0;
             float temprat = 1;
@@ -576,8 +577,8 @@ namespace FENBENOR
             int screenY = screensizeY - 2;
             int xlength = Math.Abs(maxX - minX);
             int ylength = Math.Abs(maxY - minY);
-            float xrat = xlength / screenX;
-            float yrat = ylength / screenY;
+            float xrat = (float)xlength / screenX;
+            float yrat = (float)ylength / screenY;
             float placex = 0;
             float placey = 0;
             float temprat = 1;
