@@ -168,24 +168,24 @@ Public Class PluginForm
     ''' </summary>
     Private Sub readini()
 
-        Dim file As System.IO.StreamReader
-        file = New System.IO.StreamReader(inifile)
-        Vtzh.Text = file.ReadLine
-        Vpc.Value = Convert.ToInt32(file.ReadLine)
-        Vpd.Value = Convert.ToInt32(file.ReadLine)
-        Vpsx.Value = Convert.ToInt32(file.ReadLine)
-        Vpsy.Value = Convert.ToInt32(file.ReadLine)
-        Vsl.Value = Convert.ToInt32(file.ReadLine)
-        Vzfeed.Value = Convert.ToInt32(file.ReadLine)
-        RadioManual.Checked = CBool(file.ReadLine)
-        ' This is applied after RadioManual, so if both are stored True, Auto ends up checked.
-        RadioAuto.Checked = CBool(file.ReadLine)
-        ' Setting the radios here raises no Click event, so the Enabled state of Vxp and Vyp stays
-        ' as the designer set it.
-        Vxp.Text = file.ReadLine
-        Vyp.Text = file.ReadLine
-        Checkmap.CheckState = CType(CInt(file.ReadLine), CheckState)
-        file.Close()
+        ' Using closes the file also when a value cannot be read, so later saves can write it.
+        Using file As New System.IO.StreamReader(inifile)
+            Vtzh.Text = file.ReadLine
+            Vpc.Value = Convert.ToInt32(file.ReadLine)
+            Vpd.Value = Convert.ToInt32(file.ReadLine)
+            Vpsx.Value = Convert.ToInt32(file.ReadLine)
+            Vpsy.Value = Convert.ToInt32(file.ReadLine)
+            Vsl.Value = Convert.ToInt32(file.ReadLine)
+            Vzfeed.Value = Convert.ToInt32(file.ReadLine)
+            RadioManual.Checked = CBool(file.ReadLine)
+            ' This is applied after RadioManual, so if both are stored True, Auto ends up checked.
+            RadioAuto.Checked = CBool(file.ReadLine)
+            ' Setting the radios here raises no Click event, so the Enabled state of Vxp and Vyp stays
+            ' as the designer set it.
+            Vxp.Text = file.ReadLine
+            Vyp.Text = file.ReadLine
+            Checkmap.CheckState = CType(CInt(file.ReadLine), CheckState)
+        End Using
     End Sub
 
     ''' <summary>

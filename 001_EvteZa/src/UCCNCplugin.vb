@@ -246,7 +246,9 @@ weg:
     ''' G00 moves count toward the bounds but are not drawn.
     ''' </summary>
     Public Shared Sub OpenFile()
-
+        ' The routine's numbers take a dot as decimal separator, whatever the user's culture.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
 
         Dim arrr() As String
         Dim arr() As String
@@ -646,8 +648,12 @@ weg:
         mrr3.Dispose()
         mrr2.Dispose()
         mrr1.Dispose()
+        grr.Dispose()
 
+        Dim shown As Image = myform.PictureBox1.Image
         myform.PictureBox1.Image = bmp
+        If shown IsNot Nothing Then shown.Dispose()
+        Threading.Thread.CurrentThread.CurrentCulture = culture
     End Sub
 
 
@@ -658,6 +664,9 @@ weg:
     ''' probed heights.
     ''' </summary>
     Public Shared Sub transfer()
+        ' The moves and expressions take a dot as decimal separator, whatever the user's culture.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
         Dim sw As StreamWriter
         sw = New StreamWriter(Trim(filenaam & ".ACA"))
 
@@ -696,10 +705,10 @@ weg:
                         If Left(src, 4) <> "G03 " Then
                             sw.Write(vbCrLf & src)
 
-                            ' After a line containing M06, a zeroing block follows. It is
-                            ' automatic when RadioAuto is checked; otherwise it is a pause with a
-                            ' prompt.
-                            If InStr(src, "M06 ") <> 0 Then
+                            ' After a line containing the word M06, even as its last word, a
+                            ' zeroing block follows. It is automatic when RadioAuto is checked;
+                            ' otherwise it is a pause with a prompt.
+                            If InStr(src & " ", "M06 ") <> 0 Then
                                 If myform.RadioAuto.Checked = True Then
                                     sw.Write(vbCrLf & vbCrLf & "(Auto zero tool begins here)")
                                     sw.Write(vbCrLf & "M0")
@@ -730,6 +739,8 @@ weg:
 
             words = src.Split(" ")
             For jj = 0 To words.Length - 1
+                ' The words of a trailing comment are not read.
+                If Left(words(jj), 1) = "(" Then Exit For
                 ' Right(word, Length - 2) drops the first two characters, so G00 to G03 give 0 to
                 ' 3. This needs the two-digit form that duzenle writes.
                 If InStr(words(jj), "G") <> 0 Then gg = Val(Right(words(jj), words(jj).Length - 2))
@@ -1183,6 +1194,7 @@ skip:
         ' The file is closed before Loadfile so the controller reads it complete. Loop_event then
         ' skips it because of its .ACA extension.
         sw.Close()
+        Threading.Thread.CurrentThread.CurrentCulture = culture
         UC.Loadfile(Trim(filenaam & ".ACA"))
         ' The controls stay disabled until enablecontrol runs, which Loop_event does only for a
         ' newly loaded file that is not .ACA.

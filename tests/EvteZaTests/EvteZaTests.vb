@@ -94,6 +94,36 @@ Public Class EvteZaTests
     End Sub
 
     <Fact>
+    Public Sub A_tool_change_is_followed_by_zeroing_and_a_commented_cut_is_corrected()
+        Using a As New Autolevel()
+            Dim file As String = a.Start().Load("G0 X0 Y0 Z5" & vbLf & "G1 Z-1 F100" & vbLf & "G1 X40 Y0 (CUT ALONG THE EDGE)" & vbLf & "T2 M06" & vbLf & "G1 X40 Y20" & vbLf & "G1 X0 Y0" & vbLf)
+            Hosted.Control(Of Button)(a.form, "BtnToUCCNC").PerformClick()
+            Dim written As String = System.IO.File.ReadAllText(file & ".ACA")
+            Assert.Contains(vbCrLf & "G01 X35 Y0 Z#50" & vbCrLf, written)
+            Assert.Contains("T2 M06" & vbCrLf & vbCrLf & "(If necessary zero the tool now)" & vbCrLf & "M0", written)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Under_a_comma_culture_the_routine_and_the_moves_keep_dots()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using a As New Autolevel()
+                a.Start()
+                a.Number("Vpsx").Value = 3
+                Dim file As String = a.Load(Program)
+                Hosted.Control(Of Button)(a.form, "BtnToUCCNC").PerformClick()
+                Dim written As String = System.IO.File.ReadAllText(file & ".ACA")
+                Assert.Contains("G00 X13.333" & vbLf, written)
+                Assert.DoesNotContain(",", written)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub The_settings_are_kept_in_the_ini_file()
         Using a As New Autolevel()
             a.Start().Load(Program)
