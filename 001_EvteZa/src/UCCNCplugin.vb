@@ -278,6 +278,8 @@ weg:
             If Left(arrr(ii), 1) = "G" Then
                 arr = Split(arrr(ii), " ", -1)
                 For jj = 0 To arrr(ii).Split(" ").Length - 1
+                    ' The words of a trailing comment are not read.
+                    If Left(arr(jj), 1) = "(" Then Exit For
                     If Left(arr(jj), 1) = "X" Then x1 = Val(Replace(arr(jj), "X", ""))
                     If Left(arr(jj), 1) = "Y" Then y1 = Val(Replace(arr(jj), "Y", ""))
                     If Left(arr(jj), 1) = "I" Then i1 = Val(Replace(arr(jj), "I", ""))
@@ -440,6 +442,7 @@ weg:
             If Left(arrr(ii), 1) = "G" Then
                 arr = Split(arrr(ii), " ", -1)
                 For jj = 0 To arrr(ii).Split(" ").Length - 1
+                    If Left(arr(jj), 1) = "(" Then Exit For
                     If Left(arr(jj), 1) = "X" Then x1 = Val(Replace(arr(jj), "X", ""))
                     If Left(arr(jj), 1) = "Y" Then y1 = Val(Replace(arr(jj), "Y", ""))
                     If Left(arr(jj), 1) = "I" Then i1 = Val(Replace(arr(jj), "I", ""))

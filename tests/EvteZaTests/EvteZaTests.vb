@@ -94,9 +94,10 @@ Public Class EvteZaTests
     End Sub
 
     <Fact>
-    Public Sub A_tool_change_is_followed_by_zeroing_and_a_commented_cut_is_corrected()
+    Public Sub A_tool_change_is_followed_by_zeroing_and_a_trailing_comment_is_not_read()
         Using a As New Autolevel()
-            Dim file As String = a.Start().Load("G0 X0 Y0 Z5" & vbLf & "G1 Z-1 F100" & vbLf & "G1 X40 Y0 (CUT ALONG THE EDGE)" & vbLf & "T2 M06" & vbLf & "G1 X40 Y20" & vbLf & "G1 X0 Y0" & vbLf)
+            Dim file As String = a.Start().Load("G0 X0 Y0 Z5" & vbLf & "G1 Z-1 F100" & vbLf & "G1 X40 Y0 (CUT ALONG THE EDGE TO Y30)" & vbLf & "T2 M06" & vbLf & "G1 X40 Y20" & vbLf & "G1 X0 Y0" & vbLf)
+            Assert.Equal("Y length = 20", Hosted.Control(Of Label)(a.form, "Lyl").Text)
             Hosted.Control(Of Button)(a.form, "BtnToUCCNC").PerformClick()
             Dim written As String = System.IO.File.ReadAllText(file & ".ACA")
             Assert.Contains(vbCrLf & "G01 X35 Y0 Z#50" & vbCrLf, written)
