@@ -261,6 +261,7 @@ public class FenbenorTests
             var text = f.form.cif.readme.Layersum[0].line.Where(l => l.Y1 > 105000 && l.Y1 < 390000 && l.X1 < 150000).ToList();
             Assert.NotEmpty(text);
             Assert.All(text, l => Assert.True(l.Y1 >= 199000 && l.X1 >= -1000, l.X1 + " " + l.Y1));
+            // The MTEXT keeps its chunk, so it reaches past X 20.
             Assert.True(f.form.cif.readme.Layersum[0].line.Where(l => l.Y1 > 500000).Max(l => l.X1) > 200000);
         }
     }
