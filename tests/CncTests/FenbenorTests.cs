@@ -76,6 +76,19 @@ public class FenbenorTests
         return f;
     }
 
+    /// <summary>
+    /// The code generated in a window of the sample on a thread of its own, so that a generation
+    /// that never ends fails the test with the given message instead of hanging it.
+    /// </summary>
+    static string Finished(Func<Fenbenor, string> generate, string failure)
+    {
+        string code = null;
+        Thread run = new Thread(() => { using (Fenbenor g = Opened()) code = generate(g); }) { IsBackground = true };
+        run.Start();
+        Assert.True(run.Join(60000), failure);
+        return code;
+    }
+
     [Fact]
     public void Opening_a_drawing_lists_its_layers()
     {
@@ -142,12 +155,8 @@ public class FenbenorTests
             // Passes one tool radius apart reach the middle, Y 25, within a radius.
             Assert.Contains(points, p => Math.Abs(p[1] - 25) <= 1);
             int passes = f.form.cif.polylist.Sum(g => g.Count);
-            // Conventional clears the same area: every pass shrinks the outline. It runs on its own
-            // thread, so that a pocket whose outline grows for ever fails the test instead of hanging it.
-            string conventional = null;
-            Thread run = new Thread(() => { using (Fenbenor g = Opened()) { g.Set("Tooldia", 2); g.Set("Overlap", 50); conventional = g.Generate("CUT", 3, 1); } }) { IsBackground = true };
-            run.Start();
-            Assert.True(run.Join(60000), "The Conventional pocket did not finish");
+            // Conventional clears the same area: every pass shrinks the outline.
+            string conventional = Finished(g => { g.Set("Tooldia", 2); g.Set("Overlap", 50); return g.Generate("CUT", 3, 1); }, "The Conventional pocket did not finish");
             Assert.Equal(climb, conventional);
             f.Set("Overlap", 0);
             f.Generate("CUT", 3);
@@ -170,11 +179,8 @@ public class FenbenorTests
             // Hole radius 4, tool radius 1.5: the helix runs 2.5 from the centre at X35.
             Assert.Contains("G0 X32.5 Y 25\nG0 Z0\nG03 X32.5 Y 25 I2.5 J0 Z-1\nG03 X32.5 Y 25 I2.5 J0 Z-2\nG03 X32.5 Y 25 I2.5 J0 Z-2\n", f.Generate("DRILL", 2));
         }
-        // A depth shorter than one step is cut in one turn. Its own thread fails the test instead of hanging it.
-        string shallow = null;
-        Thread run = new Thread(() => { using (Fenbenor g = Opened()) { g.Set("Startdepth", -1); g.Set("Cutdepth", -1.5m); shallow = g.Generate("DRILL", 2); } }) { IsBackground = true };
-        run.Start();
-        Assert.True(run.Join(60000), "The spiral drill did not finish");
+        // A depth shorter than one step is cut in one turn.
+        string shallow = Finished(g => { g.Set("Startdepth", -1); g.Set("Cutdepth", -1.5m); return g.Generate("DRILL", 2); }, "The spiral drill did not finish");
         Assert.Contains("G0 Z-1\nG03 X32.5 Y 25 I2.5 J0 Z-1.5\nG03 X32.5 Y 25 I2.5 J0 Z-1.5\nG0 Z5\n", shallow);
     }
 
