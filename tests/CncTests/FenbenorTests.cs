@@ -262,13 +262,13 @@ public class FenbenorTests
             Assert.Equal(2, layer.Closedpoly.Count(p => p.All(pt => pt.Y <= 100000)));
             Assert.Contains(layer.Openlayer.line, l => l.X1 == 400000 && l.X2 == 500000);
             Assert.Contains(layer.Openlayer.line, l => l.Y1 == 400000 && l.Y2 == 400000);
-            Assert.Single(f.form.cif.readme.drillpoints[0]);
+            Assert.Single(f.form.cif.reader.drillpoints[0]);
             // The text runs up and right from its insertion point at Y 20.
-            var text = f.form.cif.readme.Layersum[0].line.Where(l => l.Y1 > 105000 && l.Y1 < 390000 && l.X1 < 150000).ToList();
+            var text = f.form.cif.reader.Layersum[0].line.Where(l => l.Y1 > 105000 && l.Y1 < 390000 && l.X1 < 150000).ToList();
             Assert.NotEmpty(text);
             Assert.All(text, l => Assert.True(l.Y1 >= 199000 && l.X1 >= -1000, l.X1 + " " + l.Y1));
             // The MTEXT keeps its chunk, so it reaches past X 20.
-            Assert.True(f.form.cif.readme.Layersum[0].line.Where(l => l.Y1 > 500000).Max(l => l.X1) > 200000);
+            Assert.True(f.form.cif.reader.Layersum[0].line.Where(l => l.Y1 > 500000).Max(l => l.X1) > 200000);
         }
     }
 
@@ -288,10 +288,10 @@ public class FenbenorTests
     {
         using (Fenbenor f = Opened(Fenbenor.Line(0, 5, 10, 5)))
         {
-            Assert.Equal(0, f.form.cif.readme.XMin);
-            Assert.Equal(100000, f.form.cif.readme.XMax);
-            Assert.Equal(50000, f.form.cif.readme.YMin);
-            Assert.Equal(50000, f.form.cif.readme.YMax);
+            Assert.Equal(0, f.form.cif.reader.XMin);
+            Assert.Equal(100000, f.form.cif.reader.XMax);
+            Assert.Equal(50000, f.form.cif.reader.YMin);
+            Assert.Equal(50000, f.form.cif.reader.YMax);
         }
     }
 }

@@ -120,7 +120,7 @@ namespace DXFImporter
             }
             catch (FileNotFoundException ex)
             {
-                MessageBox.Show(ex.FileName.ToString() + " cannot be found");
+                MessageBox.Show(ex.FileName + " cannot be found");
                 return;
             }
             catch
@@ -167,7 +167,7 @@ namespace DXFImporter
             // returns unless it equals checklayername, so pass h keeps only layer h's entities.
             for (int h = 0; h < Layernames.Count; h++)
             {
-                checklayername = Layernames[h].ToString();
+                checklayername = Layernames[h];
                 worklayer = new GraphicsPath();
                 string line1 = "0";
                 string line2 = "0";
@@ -181,7 +181,7 @@ namespace DXFImporter
                 }
                 catch (FileNotFoundException ex)
                 {
-                    MessageBox.Show(ex.FileName.ToString() + " cannot be found");
+                    MessageBox.Show(ex.FileName + " cannot be found");
                     break;
                 }
                 catch
@@ -615,7 +615,7 @@ namespace DXFImporter
                             int contador = 0;
                             string aux = "";
                             double cantidad = -1;
-                            bool sexo = false;
+                            bool isfactor = false;
                             while (!continuar)
                             {
                                 char externo = texto[contador];
@@ -628,7 +628,7 @@ namespace DXFImporter
                                     continuar = true;
                                     externo = texto[contador];
                                     if (externo == 'x')
-                                        sexo = true;
+                                        isfactor = true;
                                 }
                                 contador = contador + 1;
                             }
@@ -639,7 +639,7 @@ namespace DXFImporter
                             catch (Exception) { }
                             if (cantidad != -1)
                             {
-                                if (sexo)
+                                if (isfactor)
                                 {
                                     ts.textheight = ts.textheight * cantidad;
                                 }
@@ -762,8 +762,8 @@ namespace DXFImporter
             tgp.CloseAllFigures();
             tgp.Transform(gpmatrix);
             tgp.Transform(ypmatrix);
-            double usethisthing = arctolerance * mscale;
-            tgp.Flatten(new Matrix(), (float)(int)usethisthing);
+            double flatness = arctolerance * mscale;
+            tgp.Flatten(new Matrix(), (float)(int)flatness);
             PointF focuspoint=new PointF();
             
             double maxy = double.MinValue;
@@ -853,7 +853,7 @@ namespace DXFImporter
                 ypmatrix.Translate(0, (float)-maxy);
                 gp1.Transform( ypmatrix);
                 ypmatrix = new Matrix();
-                ypmatrix.Translate((float)secondpoint.X, (float)-secondpoint.Y);
+                ypmatrix.Translate(secondpoint.X, -secondpoint.Y);
                 gp1.Transform(ypmatrix);
                 ypmatrix = new Matrix();
                 ypmatrix.Translate(0, -(float)ts.Ytol);
@@ -1106,8 +1106,6 @@ namespace DXFImporter
             double major = 0;
             double minor = 0;
             double rot = 0;
-            double ax3 = 0;
-            double ay3 = 0;
             double cx = 0;
             double cy = 0;
             double ratio = 0;
@@ -1261,10 +1259,9 @@ namespace DXFImporter
                 layer templayerobject = new layer();
                 templayerobject.layername = inputlayer.Layername;
                 templayerobject.line = new layer.lines[0];
-                double usethisthing = arctolerance * mscale;
-                inputworklayer.Flatten(new Matrix(), (float)(int)usethisthing);
+                double flatness = arctolerance * mscale;
+                inputworklayer.Flatten(new Matrix(), (float)(int)flatness);
                 GraphicsPathIterator plistgpi = new GraphicsPathIterator(inputworklayer);
-                string.Concat("Total point = ", inputworklayer.PointCount);
                 plistgpi.Rewind();
                 int totalpointinpath = 0;
                 // Each subpath gives one segment per pair of consecutive points. No segment is

@@ -40,16 +40,13 @@ namespace FENBENOR
 
         public Setting Settings;
 
-        public DXFImporter.DXFreader readme = new DXFImporter.DXFreader();
+        public DXFImporter.DXFreader reader = new DXFImporter.DXFreader();
 
         public void LoadDXF(String filename)
         {
-            List<List<IntPoint>> yyy = new List<List<IntPoint>>();
-            layer something = new layer();
-            something.line = new layer.lines[0];
-            readme = new DXFImporter.DXFreader();
-            readme.mainform = mainform;
-            readme.arctolerance = Settings.arctolerance;
+            reader = new DXFImporter.DXFreader();
+            reader.mainform = mainform;
+            reader.arctolerance = Settings.arctolerance;
             openthisfile = filename;
             if (openthisfile == "")
             {
@@ -61,11 +58,11 @@ namespace FENBENOR
 
         private void Doload()
         {
-            readme.ReadFromFile(openthisfile);
-            readme.worklayer = null;
+            reader.ReadFromFile(openthisfile);
+            reader.worklayer = null;
             Layersdata = new List<Clayerdata>();
-            sortpath xxx = new sortpath();
-            xxx.Getopenandclosedlayers(readme.Layersum, out Layersdata);
+            sortpath sorter = new sortpath();
+            sorter.Getopenandclosedlayers(reader.Layersum, out Layersdata);
 
         }
 
@@ -78,16 +75,16 @@ namespace FENBENOR
             if (Settings.layernumber != -1)
             {
 
-                string ddumpy = Settings.tooldia.ToString();
+                string tooldiatext = Settings.tooldia.ToString();
               
-                ddumpy = ddumpy.Replace('.', dl);
-                ddumpy = ddumpy.Replace(',', dl);
+                tooldiatext = tooldiatext.Replace('.', dl);
+                tooldiatext = tooldiatext.Replace(',', dl);
                 int whichlayer = Settings.layernumber;
                 cutpoly = new List<List<IntPoint>>();
                 operations process = new operations();
                 // The value is a radius in scaled units: a tool diameter of 6 with mscale 1000
                 // gives 3000.
-                double cuttooldouble = (double)Convert.ToDecimal(ddumpy) * readme.mscale / 2;
+                double cuttooldouble = (double)Convert.ToDecimal(tooldiatext) * reader.mscale / 2;
                 if (Settings.Operationnumber == 1)
                 {
                     cuttooldouble = -cuttooldouble;
@@ -109,14 +106,14 @@ namespace FENBENOR
             if (Settings.layernumber != -1)
             {
 
-                string ddumpy = Settings.tooldia.ToString();
+                string tooldiatext = Settings.tooldia.ToString();
               
-                ddumpy = ddumpy.Replace('.', dl);
-                ddumpy = ddumpy.Replace(',', dl);
+                tooldiatext = tooldiatext.Replace('.', dl);
+                tooldiatext = tooldiatext.Replace(',', dl);
                 int whichlayer = Settings.layernumber;
                 cutpoly = new List<List<IntPoint>>();
                 operations process = new operations();
-                double cuttooldouble = (double)Convert.ToDecimal(ddumpy) * readme.mscale / 2;
+                double cuttooldouble = (double)Convert.ToDecimal(tooldiatext) * reader.mscale / 2;
                 if (Settings.Operationnumber == 1)
                 {
                     cuttooldouble = -cuttooldouble;
@@ -138,14 +135,14 @@ namespace FENBENOR
             if (Settings.layernumber != -1)
             {
 
-                string ddumpy = Settings.tooldia.ToString();
+                string tooldiatext = Settings.tooldia.ToString();
              
-                ddumpy = ddumpy.Replace('.', dl);
-                ddumpy = ddumpy.Replace(',', dl);
+                tooldiatext = tooldiatext.Replace('.', dl);
+                tooldiatext = tooldiatext.Replace(',', dl);
                 int whichlayer = Settings.layernumber;
                 cutpoly = new List<List<IntPoint>>();
                 operations process = new operations();
-                double cuttooldouble = (double)Convert.ToDecimal(ddumpy) * readme.mscale / 2;
+                double cuttooldouble = (double)Convert.ToDecimal(tooldiatext) * reader.mscale / 2;
                 if (Settings.Operationnumber == 1)
                 {
                     cuttooldouble = -cuttooldouble;
@@ -154,7 +151,7 @@ namespace FENBENOR
                 cutpoly = Layersdata[whichlayer].Closedpoly;
                 resultpoly = new List<List<IntPoint>>();
                 polylist = new List<List<List<IntPoint>>>();
-                bool xl = true;
+                bool firstpass = true;
                 double k = cuttooldouble;
                 List<List<IntPoint>> cutpoly1 = new List<List<IntPoint>>();
                 do
@@ -168,16 +165,16 @@ namespace FENBENOR
                     int cutpolysize = cutpoly.Count;
                   
                     
-                    if (xl)
+                    if (firstpass)
                     {
                         k = (2 * cuttooldouble * (100 - Settings.tooloverlap) / 100);
-                        xl = false;
+                        firstpass = false;
                         
                     }
 
-                    for (int bill = 0; bill < cutpoly.Count; bill++)
+                    for (int polyind = 0; polyind < cutpoly.Count; polyind++)
                     {
-                        resultpoly.Add(cutpoly[bill]);
+                        resultpoly.Add(cutpoly[polyind]);
                     }
                     // Each offset level is kept as its own list, so Sortpockets can order levels;
                     // resultpoly keeps the same polygons flattened.
@@ -185,8 +182,8 @@ namespace FENBENOR
                 } while (cutpoly.Count > 0);
 
                 
-                sortpath pth = new sortpath();
-                polylist = pth.Sortpockets(polylist, Math.Abs(cuttooldouble));
+                sortpath sorter = new sortpath();
+                polylist = sorter.Sortpockets(polylist, Math.Abs(cuttooldouble));
                 cutpolyarray = new List<List<List<IntPoint>>>();
             }
         }

@@ -86,7 +86,7 @@ namespace FENBENOR
                     Thread.Sleep(sleptime);
                     sleptcounter = 0;
                 }
-                for (int tji = 0; tji < outpolysArray.Count; tji++)
+                for (int groupind = 0; groupind < outpolysArray.Count; groupind++)
                 {
                     sleptcounter++;
                     if (sleptcounter >= 100)
@@ -97,11 +97,11 @@ namespace FENBENOR
                     // Each group starts from safe height, so only its first path is reached with a
                     // rapid move; later paths are joined with feed moves at depth.
                     lastZ = safeZ;
-                    int pathscount = outpolysArray[tji].Count;
-                    int[] lastidxes = new int[outpolysArray[tji].Count];
+                    int pathscount = outpolysArray[groupind].Count;
+                    int[] lastidxes = new int[outpolysArray[groupind].Count];
                     for (int j = 0; j < pathscount; j++)
                     {
-                        lastidxes[j] = outpolysArray[tji][j].Count - 1;
+                        lastidxes[j] = outpolysArray[groupind][j].Count - 1;
                         sleptcounter++;
                         if (sleptcounter >= 100)
                         {
@@ -121,11 +121,11 @@ namespace FENBENOR
                         {
                             // Machine coordinate = (point - origin) / mscale, rounded to 6 places,
                             // e.g. X 25000, origin 5000, mscale 1000 gives 20.
-                            code += "G0 X" + rnd(((double)((double)outpolysArray[tji][j][0].X / (double)mainform.cif.readme.mscale) - (mainform.cif.originX / (double)mainform.cif.readme.mscale))) + " Y" + rnd(((double)((double)outpolysArray[tji][j][0].Y / (double)mainform.cif.readme.mscale) - (mainform.cif.originY / (double)mainform.cif.readme.mscale))) + Environment.NewLine;
+                            code += "G0 X" + rnd((double)outpolysArray[groupind][j][0].X / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale) + " Y" + rnd((double)outpolysArray[groupind][j][0].Y / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale) + Environment.NewLine;
                         }
                         else
                         {
-                            code += "G1 X" + rnd(((double)((double)outpolysArray[tji][j][0].X / (double)mainform.cif.readme.mscale) - (mainform.cif.originX / (double)mainform.cif.readme.mscale))) + " Y" + rnd(((double)((double)outpolysArray[tji][j][0].Y / (double)mainform.cif.readme.mscale) - (mainform.cif.originY / (double)mainform.cif.readme.mscale))) + Environment.NewLine;
+                            code += "G1 X" + rnd((double)outpolysArray[groupind][j][0].X / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale) + " Y" + rnd((double)outpolysArray[groupind][j][0].Y / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale) + Environment.NewLine;
                         }
                         // Plunges at the plunge rate only when the tool is not already at this
                         // pass depth, then restores the feed rate.
@@ -145,14 +145,14 @@ namespace FENBENOR
                                 Thread.Sleep(sleptime);
                                 sleptcounter = 0;
                             }
-                            code += "G1 X" + rnd(((double)((double)outpolysArray[tji][j][i].X / (double)mainform.cif.readme.mscale) - (mainform.cif.originX / (double)mainform.cif.readme.mscale))) + " Y" + rnd(((double)((double)outpolysArray[tji][j][i].Y / (double)mainform.cif.readme.mscale) - (mainform.cif.originY / (double)mainform.cif.readme.mscale))) + Environment.NewLine;
+                            code += "G1 X" + rnd((double)outpolysArray[groupind][j][i].X / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale) + " Y" + rnd((double)outpolysArray[groupind][j][i].Y / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale) + Environment.NewLine;
                             lastpoint = i;
                         }
                         // Closes the outline back to its first point, but only when at least one
                         // point was cut.
                         if (lastpoint != -1)
                         {
-                            code += "G1 X" + rnd(((double)((double)outpolysArray[tji][j][0].X / (double)mainform.cif.readme.mscale) - (mainform.cif.originX / (double)mainform.cif.readme.mscale))) + " Y" + rnd(((double)((double)outpolysArray[tji][j][0].Y / (double)mainform.cif.readme.mscale) - (mainform.cif.originY / (double)mainform.cif.readme.mscale))) + Environment.NewLine;
+                            code += "G1 X" + rnd((double)outpolysArray[groupind][j][0].X / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale) + " Y" + rnd((double)outpolysArray[groupind][j][0].Y / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale) + Environment.NewLine;
                         }
                     }
                     code += "G0 Z" + safeZ + Environment.NewLine;
@@ -192,7 +192,7 @@ namespace FENBENOR
             code += "F" + feedrate + Environment.NewLine;
             code += "M3 S" + spindlespeed + Environment.NewLine;
             int sleptcounter = 0;
-            for (int tji = 0; tji < outpolysArray.Count; tji++)
+            for (int groupind = 0; groupind < outpolysArray.Count; groupind++)
             {
                 sleptcounter++;
                 if (sleptcounter >= 100)
@@ -201,11 +201,11 @@ namespace FENBENOR
                     sleptcounter = 0;
                 }
                 double maxZ = startdepth;
-                int pathscount = outpolysArray[tji].Count;
-                int[] lastidxes = new int[outpolysArray[tji].Count];
+                int pathscount = outpolysArray[groupind].Count;
+                int[] lastidxes = new int[outpolysArray[groupind].Count];
                 for (int j = 0; j < pathscount; j++)
                 {
-                    lastidxes[j] = outpolysArray[tji][j].Count - 1;
+                    lastidxes[j] = outpolysArray[groupind][j].Count - 1;
                     sleptcounter++;
                     if (sleptcounter >= 100)
                     {
@@ -222,7 +222,7 @@ namespace FENBENOR
                         sleptcounter = 0;
                     }
                     code += "G0 Z" + safeZ + Environment.NewLine;
-                    code += "G0 X" + rnd(((double)((double)outpolysArray[tji][j][0].X / (double)mainform.cif.readme.mscale) - (mainform.cif.originX / (double)mainform.cif.readme.mscale))) + " Y" + rnd(((double)((double)outpolysArray[tji][j][0].Y / (double)mainform.cif.readme.mscale) - (mainform.cif.originY / (double)mainform.cif.readme.mscale))) + Environment.NewLine;
+                    code += "G0 X" + rnd((double)outpolysArray[groupind][j][0].X / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale) + " Y" + rnd((double)outpolysArray[groupind][j][0].Y / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale) + Environment.NewLine;
                     Boolean lastturn = false;
                     maxZ = startdepth;
                     // The first pass runs at startdepth itself; a startdepth below cutdepth makes
@@ -241,12 +241,12 @@ namespace FENBENOR
                                 Thread.Sleep(sleptime);
                                 sleptcounter = 0;
                             }
-                            code += "G1 X" + rnd(((double)((double)outpolysArray[tji][j][i].X / (double)mainform.cif.readme.mscale) - (mainform.cif.originX / (double)mainform.cif.readme.mscale))) + " Y" + rnd(((double)((double)outpolysArray[tji][j][i].Y / (double)mainform.cif.readme.mscale) - (mainform.cif.originY / (double)mainform.cif.readme.mscale))) + Environment.NewLine;
+                            code += "G1 X" + rnd((double)outpolysArray[groupind][j][i].X / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale) + " Y" + rnd((double)outpolysArray[groupind][j][i].Y / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale) + Environment.NewLine;
                             lastpoint = i;
                         }
                         if (lastpoint != -1)
                         {
-                            code += "G1 X" + rnd(((double)((double)outpolysArray[tji][j][0].X / (double)mainform.cif.readme.mscale) - (mainform.cif.originX / (double)mainform.cif.readme.mscale))) + " Y" + rnd(((double)((double)outpolysArray[tji][j][0].Y / (double)mainform.cif.readme.mscale) - (mainform.cif.originY / (double)mainform.cif.readme.mscale))) + Environment.NewLine;
+                            code += "G1 X" + rnd((double)outpolysArray[groupind][j][0].X / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale) + " Y" + rnd((double)outpolysArray[groupind][j][0].Y / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale) + Environment.NewLine;
                         }
                         // Stops after the clamped final pass, or when a step lands exactly on
                         // cutdepth.
@@ -295,10 +295,10 @@ namespace FENBENOR
                     sleptcounter = 0;
                 }
                 double tmp1 = drillpoints[i].X;
-                tmp1 = tmp1 / mainform.cif.readme.mscale - (mainform.cif.originX / (double)mainform.cif.readme.mscale);
+                tmp1 = tmp1 / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale;
                 tmp1 = rnd(tmp1);
                 double tmp2 = drillpoints[i].Y;
-                tmp2 = tmp2 / mainform.cif.readme.mscale - (mainform.cif.originY / (double)mainform.cif.readme.mscale);
+                tmp2 = tmp2 / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale;
                 tmp2 = rnd(tmp2);
                 // The point is converted with the same origin offset and scale as outline points.
                 code += "G0 X" + tmp1 + " Y " + tmp2 + Environment.NewLine;
@@ -337,8 +337,8 @@ namespace FENBENOR
             // Rounds the step so the depth divides evenly: count = whole steps that fit, then step
             // = depth / count, e.g. start 0, cut -3, step 1.2 gives count 2 and step 1.5. A depth
             // less than one step is cut in one step.
-            decimal maxdepth = (decimal)(int)((startdepth - cutdepth) / (double)depthperpass);
-            if (maxdepth != (decimal)0)
+            decimal maxdepth = (decimal)(int)((startdepth - cutdepth) / depthperpass);
+            if (maxdepth != 0)
             {
                 maxdepth = (decimal)(startdepth - cutdepth) / maxdepth;
             }
@@ -355,15 +355,15 @@ namespace FENBENOR
                     Thread.Sleep(sleptime);
                     sleptcounter = 0;
                 }
-                double diametertocut = (double)drillpoints[i].radius * 2 / (double)mainform.cif.readme.mscale;
+                double diametertocut = (double)drillpoints[i].radius * 2 / mainform.cif.reader.mscale;
                 // Holes whose diameter is smaller than the tool diameter get no code.
                 if (tooldia <= diametertocut)
                 {
                     double tmp1 = drillpoints[i].X;
-                    tmp1 = tmp1 / mainform.cif.readme.mscale - (mainform.cif.originX / (double)mainform.cif.readme.mscale);
+                    tmp1 = tmp1 / mainform.cif.reader.mscale - mainform.cif.originX / mainform.cif.reader.mscale;
                     double tmp2 = drillpoints[i].Y;
-                    tmp2 = tmp2 / mainform.cif.readme.mscale - (mainform.cif.originY / (double)mainform.cif.readme.mscale);
-                    double IDistance = (double)((double)(drillpoints[i].radius * 2) / (double)mainform.cif.readme.mscale - (double)tooldia) / 2;
+                    tmp2 = tmp2 / mainform.cif.reader.mscale - mainform.cif.originY / mainform.cif.reader.mscale;
+                    double IDistance = ((double)(drillpoints[i].radius * 2) / mainform.cif.reader.mscale - tooldia) / 2;
                     // The helix starts I left of the hole's centre, so the arcs are centred on it.
                     double gotox = tmp1 - IDistance;
                     gotox = rnd(gotox);
@@ -389,7 +389,7 @@ namespace FENBENOR
                         }
                         // A tool as wide as the hole leaves no arc to mill, so a peck cycle is
                         // used instead.
-                        if (IDistance != (double)0)
+                        if (IDistance != 0)
                         {
                             code += "G03 X" + gotox + " Y " + gotoy + " I" + IDistance + " J0 Z" + rnd((double)Zheight) + Environment.NewLine;
                         }
@@ -403,7 +403,7 @@ namespace FENBENOR
                         if (Zheight <= (decimal)cutdepth)
                         {
                             Zheight = (decimal)cutdepth;
-                            if (maxdepth != (decimal)0)
+                            if (maxdepth != 0)
                             {
                                 code += "G03 X" + gotox + " Y " + gotoy + " I" + IDistance + " J0 Z" + Zheight + Environment.NewLine;
                             }

@@ -1,5 +1,4 @@
 using System.Drawing;
-using ClipperLib;
 
 namespace FENBENOR
 {
@@ -25,9 +24,9 @@ namespace FENBENOR
         public FontInfo(Font the_font)
         {
             // Design units per em; each cell metric is size * metric / em_height.
-            float em_height = the_font.FontFamily.GetEmHeight(the_font.Style) / (float)1;
+            float em_height = the_font.FontFamily.GetEmHeight(the_font.Style);
             EmHeightPixels = the_font.Size;
-            float design_to_pixel = (float)the_font.Size;
+            float design_to_pixel = the_font.Size;
             // Example: size 12, cell ascent 1854, em height 2048 gives about 10.86.
             AscentPixels = the_font.Size * the_font.FontFamily.GetCellAscent(the_font.Style) / em_height;
             DescentPixels = the_font.Size * the_font.FontFamily.GetCellDescent(the_font.Style) / em_height;

@@ -79,7 +79,7 @@ namespace FENBENOR
                 codegen.mainform = this;
                 draw2D screen = new draw2D();
                 screen.mainform = this;
-                DXFImporter.DXFreader reader = cif.readme;
+                DXFImporter.DXFreader reader = cif.reader;
                 float thin = reader.mscale / 10f;
                 float toolwidth = (float)(tooldia * reader.mscale / 2);
                 screen.initscreen((int)reader.XMin, (int)reader.XMax, (int)reader.YMin, (int)reader.YMax);

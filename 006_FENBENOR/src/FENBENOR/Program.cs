@@ -660,7 +660,7 @@ namespace FENBENOR
             // Coordinate differences are held in long and squared as double, so large Clipper
             // coordinates do not overflow before the square root.
             double hossz = Math.Pow(lx, 2) + Math.Pow(ly, 2);
-            hossz = (double)Math.Sqrt(hossz);
+            hossz = Math.Sqrt(hossz);
 
             if (hossz < tolerance)
             {

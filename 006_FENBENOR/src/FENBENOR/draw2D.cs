@@ -31,9 +31,9 @@ namespace FENBENOR
             screensizeX = mainform.pb4.Width;
             screensizeY = mainform.pb4.Height;
             bmp1 = new Bitmap(screensizeX, screensizeY, System.Drawing.Imaging.PixelFormat.Format32bppPArgb);
-            using (Graphics gtmep = Graphics.FromImage(bmp1))
+            using (Graphics graphics = Graphics.FromImage(bmp1))
             using (SolidBrush white = new SolidBrush(Color.White))
-                gtmep.FillRectangle(white, 0, 0, bmp1.Width, bmp1.Height);
+                graphics.FillRectangle(white, 0, 0, bmp1.Width, bmp1.Height);
             this.minX = minX;
             this.maxX = maxX;
             this.minY = minY;
@@ -56,9 +56,9 @@ namespace FENBENOR
                 gp.AddLine(X1 / magpost, Y1 / magpost, X2 / magpost, Y2 / magpost);
                 gp.CloseFigure();
             }
-            Graphics gtmep = Graphics.FromImage(bmp1);
+            Graphics graphics = Graphics.FromImage(bmp1);
             Pen p = new Pen(linecol, linewidth);
-            gtmep.DrawPath(p, gp);
+            graphics.DrawPath(p, gp);
             bmp1.RotateFlip(RotateFlipType.Rotate180FlipX);
         }
         public void drawopenpath(layer imp, float offset, Color linecol, int linewidth, float Zoomin)
@@ -96,8 +96,8 @@ namespace FENBENOR
 
                 // Shifting by minX and minY puts the drawing's minimum corner at the centred
                 // offset rather than at the origin.
-                placex = placex - ((float)minX / temprat);
-                placey = placey - ((float)minY / temprat);
+                placex = placex - (minX / temprat);
+                placey = placey - (minY / temprat);
 
 
 
@@ -107,13 +107,13 @@ namespace FENBENOR
 
 
 
-                Graphics gtmep = Graphics.FromImage(bmp1);
+                Graphics graphics = Graphics.FromImage(bmp1);
 
 
                 for (int i = 0; i < imp.line.Length; i++)
                 {
 
-                    gtmep.DrawLine(p, placex + (float)(imp.line[i].X1 / temprat), placey + (float)(imp.line[i].Y1 / temprat), placex + (float)(imp.line[i].X2 / temprat), placey + (float)(imp.line[i].Y2 / temprat));
+                    graphics.DrawLine(p, placex + imp.line[i].X1 / temprat, placey + imp.line[i].Y1 / temprat, placex + imp.line[i].X2 / temprat, placey + imp.line[i].Y2 / temprat);
                   
                 }
 
@@ -133,8 +133,8 @@ namespace FENBENOR
 
 
 
-            Graphics gtmep = Graphics.FromImage(bmp1);
-            gtmep.DrawLine(p, 0, 0, 500, 500);
+            Graphics graphics = Graphics.FromImage(bmp1);
+            graphics.DrawLine(p, 0, 0, 500, 500);
         }
         public void sendimage()
         {
@@ -178,8 +178,8 @@ namespace FENBENOR
             // width of 5 units at a scale of 2 units per pixel gives a 5 pixel pen.
             linewidth = linewidth / temprat * 2;
 
-            placex = placex - ((float)minX / temprat);
-            placey = placey - ((float)minY / temprat);
+            placex = placex - (minX / temprat);
+            placey = placey - (minY / temprat);
 
 
 
@@ -195,10 +195,9 @@ namespace FENBENOR
             p.DashCap = System.Drawing.Drawing2D.DashCap.Round;
             
 
-            Graphics gtmep = Graphics.FromImage(bmp1);
+            Graphics graphics = Graphics.FromImage(bmp1);
 
 
-            GraphicsPath gp = new GraphicsPath();
 
             int polylength = outpolys.Count;
             int[] pslength = new int[outpolys.Count];
@@ -217,7 +216,7 @@ namespace FENBENOR
                 {
 
 
-                    gtmep.DrawLine(p, placex + (float)(outpolys[i][j].X / temprat), placey + (float)(outpolys[i][j].Y / temprat), placex + (float)(outpolys[i][j + 1].X / temprat), placey + (float)(outpolys[i][j + 1].Y / temprat));
+                    graphics.DrawLine(p, placex + outpolys[i][j].X / temprat, placey + outpolys[i][j].Y / temprat, placex + outpolys[i][j + 1].X / temprat, placey + outpolys[i][j + 1].Y / temprat);
 
                     startpoint = j;
                 }
@@ -226,7 +225,7 @@ namespace FENBENOR
                 // single-point polygon draws nothing and does not throw.
                 if (startpoint != -1)
                 {
-                    gtmep.DrawLine(p, placex + (float)(outpolys[i][0].X / temprat), placey + (float)(outpolys[i][0].Y / temprat), placex + (float)(outpolys[i][outpolys[i].Count - 1].X / temprat), placey + (float)(outpolys[i][outpolys[i].Count - 1].Y / temprat));
+                    graphics.DrawLine(p, placex + outpolys[i][0].X / temprat, placey + outpolys[i][0].Y / temprat, placex + outpolys[i][outpolys[i].Count - 1].X / temprat, placey + outpolys[i][outpolys[i].Count - 1].Y / temprat);
                 }
             }
 
@@ -271,8 +270,8 @@ namespace FENBENOR
 
             linewidth = linewidth / temprat * 2;
 
-            placex = placex - ((float)minX / temprat);
-            placey = placey - ((float)minY / temprat);
+            placex = placex - (minX / temprat);
+            placey = placey - (minY / temprat);
 
 
 
@@ -284,15 +283,7 @@ namespace FENBENOR
             p.LineJoin = System.Drawing.Drawing2D.LineJoin.Round;
             p.DashCap = System.Drawing.Drawing2D.DashCap.Round;
 
-            Graphics gtmep = Graphics.FromImage(bmp1);
-            GraphicsPath gp = new GraphicsPath();
-
-            int polylength = outpolys.Count;
-            int[] pslength = new int[outpolys.Count];
-            for (int i = 0; i < polylength; i++)
-            {
-                pslength[i] = outpolys[i].Count - 1;
-            }
+            Graphics graphics = Graphics.FromImage(bmp1);
 
             // With one polygon the loop draws nothing. An empty inner polygon would throw on index
             // 0.
@@ -300,7 +291,7 @@ namespace FENBENOR
             {
                 for (int i = 0; i < outpolys.Count - 1; i++)
                 {
-                    gtmep.DrawLine(p, placex + (float)(outpolys[i][0].X / temprat), placey + (float)(outpolys[i][0].Y / temprat), placex + (float)(outpolys[i + 1][0].X / temprat), placey + (float)(outpolys[i + 1][0].Y / temprat));
+                    graphics.DrawLine(p, placex + outpolys[i][0].X / temprat, placey + outpolys[i][0].Y / temprat, placex + outpolys[i + 1][0].X / temprat, placey + outpolys[i + 1][0].Y / temprat);
                 }
 
             }
@@ -346,8 +337,8 @@ namespace FENBENOR
 
             linewidth = linewidth / temprat * 2;
 
-            placex = placex - ((float)minX / temprat);
-            placey = placey - ((float)minY / temprat);
+            placex = placex - (minX / temprat);
+            placey = placey - (minY / temprat);
 
 
 
@@ -359,21 +350,13 @@ namespace FENBENOR
             p.LineJoin = System.Drawing.Drawing2D.LineJoin.Round;
             p.DashCap = System.Drawing.Drawing2D.DashCap.Round;
 
-            Graphics gtmep = Graphics.FromImage(bmp1);
-            GraphicsPath gp = new GraphicsPath();
-
-            int polylength = outpolys.Count;
-            int[] pslength = new int[outpolys.Count];
-            for (int i = 0; i < polylength; i++)
-            {
-                pslength[i] = outpolys[i].Count - 1;
-            }
+            Graphics graphics = Graphics.FromImage(bmp1);
 
             if (outpolys.Count > 0)
             {
                 for (int i = 0; i < outpolys.Count - 1; i++)
                 {
-                    gtmep.DrawLine(p, placex + (float)(outpolys[i][outpolys[i].Count - 1][0].X / temprat), placey + (float)(outpolys[i][outpolys[i].Count - 1][0].Y / temprat), placex + (float)(outpolys[i + 1][0][0].X / temprat), placey + (float)(outpolys[i + 1][0][0].Y / temprat));
+                    graphics.DrawLine(p, placex + outpolys[i][outpolys[i].Count - 1][0].X / temprat, placey + outpolys[i][outpolys[i].Count - 1][0].Y / temprat, placex + outpolys[i + 1][0][0].X / temprat, placey + outpolys[i + 1][0][0].Y / temprat);
                 }
 
             }
@@ -415,8 +398,8 @@ namespace FENBENOR
             // The marker pen width comes from offset, not from the linewidth parameter.
             linewidth = offset / temprat * 2;
 
-            placex = placex - ((float)minX / temprat);
-            placey = placey - ((float)minY / temprat);
+            placex = placex - (minX / temprat);
+            placey = placey - (minY / temprat);
 
             bmp1.RotateFlip(RotateFlipType.Rotate180FlipX);
 
@@ -426,11 +409,10 @@ namespace FENBENOR
             p.LineJoin = System.Drawing.Drawing2D.LineJoin.Round;
 
 
-            Graphics gtmep = Graphics.FromImage(bmp1);
-            GraphicsPath gp = new GraphicsPath();
+            Graphics graphics = Graphics.FromImage(bmp1);
 
 
-            gtmep.TextRenderingHint = System.Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit;
+            graphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit;
             float pwidth = 10;
 
             float posx1 = (float)(XMin / temprat) + placex;
@@ -441,17 +423,17 @@ namespace FENBENOR
 
             // Each pair of lines draws a cross of half-size pwidth pixels at one corner of the
             // XMin/YMin–XMax/YMax box.
-            gtmep.DrawLine(p, posx1 - pwidth, posy1, posx1 + pwidth, posy1);
-            gtmep.DrawLine(p, posx1, posy1 - pwidth, posx1, posy1 + pwidth);
+            graphics.DrawLine(p, posx1 - pwidth, posy1, posx1 + pwidth, posy1);
+            graphics.DrawLine(p, posx1, posy1 - pwidth, posx1, posy1 + pwidth);
 
-            gtmep.DrawLine(p, posx1 - pwidth, posy2, posx1 + pwidth, posy2);
-            gtmep.DrawLine(p, posx1, posy2 - pwidth, posx1, posy2 + pwidth);
+            graphics.DrawLine(p, posx1 - pwidth, posy2, posx1 + pwidth, posy2);
+            graphics.DrawLine(p, posx1, posy2 - pwidth, posx1, posy2 + pwidth);
 
-            gtmep.DrawLine(p, posx2 - pwidth, posy2, posx2 + pwidth, posy2);
-            gtmep.DrawLine(p, posx2, posy2 - pwidth, posx2, posy2 + pwidth);
+            graphics.DrawLine(p, posx2 - pwidth, posy2, posx2 + pwidth, posy2);
+            graphics.DrawLine(p, posx2, posy2 - pwidth, posx2, posy2 + pwidth);
 
-            gtmep.DrawLine(p, posx2 - pwidth, posy1, posx2 + pwidth, posy1);
-            gtmep.DrawLine(p, posx2, posy1 - pwidth, posx2, posy1 + pwidth);
+            graphics.DrawLine(p, posx2 - pwidth, posy1, posx2 + pwidth, posy1);
+            graphics.DrawLine(p, posx2, posy1 - pwidth, posx2, posy1 + pwidth);
 
             // Text is drawn after the flip back so labels are not mirrored; label positions are in
             // unflipped pixels, which is why Y offsets are added and not subtracted.
@@ -459,28 +441,28 @@ namespace FENBENOR
 
             // The labels take their coordinates from the loaded reader, not from the parameters,
             // and divide by mscale to return to drawing units relative to the chosen origin.
-            string st1 = "X" + ((mainform.cif.readme.XMin / mainform.cif.readme.mscale) - (mainform.cif.originX / mainform.cif.readme.mscale));
-            string st2 = "Y" + ((mainform.cif.readme.YMin / mainform.cif.readme.mscale) - (mainform.cif.originY / mainform.cif.readme.mscale));
+            string st1 = "X" + ((mainform.cif.reader.XMin / mainform.cif.reader.mscale) - (mainform.cif.originX / mainform.cif.reader.mscale));
+            string st2 = "Y" + ((mainform.cif.reader.YMin / mainform.cif.reader.mscale) - (mainform.cif.originY / mainform.cif.reader.mscale));
 
-            string st3 = "X" + ((mainform.cif.readme.XMax / mainform.cif.readme.mscale) - (mainform.cif.originX / mainform.cif.readme.mscale));
-            string st4 = "Y" + ((mainform.cif.readme.YMax / mainform.cif.readme.mscale) - (mainform.cif.originY / mainform.cif.readme.mscale));
+            string st3 = "X" + ((mainform.cif.reader.XMax / mainform.cif.reader.mscale) - (mainform.cif.originX / mainform.cif.reader.mscale));
+            string st4 = "Y" + ((mainform.cif.reader.YMax / mainform.cif.reader.mscale) - (mainform.cif.originY / mainform.cif.reader.mscale));
 
             Font font = new Font("Arial", 12);
             SizeF strsize = System.Windows.Forms.TextRenderer.MeasureText(st1, font);
 
             SolidBrush mybrush = new SolidBrush(Color.Black);
             PointF position = new PointF(posx1 - pwidth - (strsize.Width), posy2 - pwidth + (strsize.Height));
-            gtmep.DrawString(st1, font, mybrush, position);
+            graphics.DrawString(st1, font, mybrush, position);
 
 
             position = new PointF(posx1 - pwidth - (strsize.Width), posy2 - pwidth + (2 * strsize.Height));
-            gtmep.DrawString(st2, font, mybrush, position);
+            graphics.DrawString(st2, font, mybrush, position);
 
             position = new PointF(posx2 + pwidth, posy1 - 2 * (strsize.Height));
-            gtmep.DrawString(st3, font, mybrush, position);
+            graphics.DrawString(st3, font, mybrush, position);
 
             position = new PointF(posx2 + pwidth, posy1 - (strsize.Height));
-            gtmep.DrawString(st4, font, mybrush, position);
+            graphics.DrawString(st4, font, mybrush, position);
 
         }
 
@@ -517,8 +499,8 @@ namespace FENBENOR
             
             linewidth = linewidth / temprat * 2;
 
-            placex = placex - ((float)minX / temprat);
-            placey = placey - ((float)minY / temprat);
+            placex = placex - (minX / temprat);
+            placey = placey - (minY / temprat);
 
 
 
@@ -544,8 +526,7 @@ namespace FENBENOR
             p3.DashCap = System.Drawing.Drawing2D.DashCap.Round;
 
 
-            Graphics gtmep = Graphics.FromImage(bmp1);
-            GraphicsPath gp = new GraphicsPath();
+            Graphics graphics = Graphics.FromImage(bmp1);
 
             
             // Sorting by X sets the red travel-line order. This sorts the caller's list in place.
@@ -554,18 +535,18 @@ namespace FENBENOR
             {
 
 
-                gtmep.DrawEllipse(p, placex + ((float)(drillpoints[i].X / temprat)) - linewidth / 2, placey + (float)(drillpoints[i].Y / temprat) - linewidth / 2, linewidth, linewidth);
+                graphics.DrawEllipse(p, placex + (drillpoints[i].X / temprat) - linewidth / 2, placey + drillpoints[i].Y / temprat - linewidth / 2, linewidth, linewidth);
                 if (i > 0)
                 {
-                     gtmep.DrawLine(p3, placex + ((float)(drillpoints[i-1].X / temprat)), placey + ((float)(drillpoints[i-1].Y / temprat)), placex + ((float)(drillpoints[i].X / temprat)), placey + ((float)(drillpoints[i].Y / temprat)));
+                     graphics.DrawLine(p3, placex + (drillpoints[i-1].X / temprat), placey + (drillpoints[i-1].Y / temprat), placex + (drillpoints[i].X / temprat), placey + (drillpoints[i].Y / temprat));
                 }
             }
 
            
             for (int i = 0; i < drillpoints.Count; i++)
             {
-                gtmep.DrawLine(p4, placex + ((float)(drillpoints[i].X / temprat)) - linewidth / 2, placey + ((float)(drillpoints[i].Y / temprat)) - linewidth / 2, placex + ((float)(drillpoints[i].X / temprat)) + linewidth / 2, placey + ((float)(drillpoints[i].Y / temprat)) + linewidth / 2);
-                gtmep.DrawLine(p4, placex + ((float)(drillpoints[i].X / temprat)) - linewidth / 2, placey + ((float)(drillpoints[i].Y / temprat)) + linewidth / 2, placex + ((float)(drillpoints[i].X / temprat)) + linewidth / 2, placey + ((float)(drillpoints[i].Y / temprat)) - linewidth / 2);
+                graphics.DrawLine(p4, placex + (drillpoints[i].X / temprat) - linewidth / 2, placey + (drillpoints[i].Y / temprat) - linewidth / 2, placex + (drillpoints[i].X / temprat) + linewidth / 2, placey + (drillpoints[i].Y / temprat) + linewidth / 2);
+                graphics.DrawLine(p4, placex + (drillpoints[i].X / temprat) - linewidth / 2, placey + (drillpoints[i].Y / temprat) + linewidth / 2, placex + (drillpoints[i].X / temprat) + linewidth / 2, placey + (drillpoints[i].Y / temprat) - linewidth / 2);
             }
             
             bmp1.RotateFlip(RotateFlipType.Rotate180FlipX);
@@ -601,8 +582,8 @@ namespace FENBENOR
 
             linewidth = linewidth / temprat * 2;
 
-            placex = placex - ((float)minX / temprat);
-            placey = placey - ((float)minY / temprat);
+            placex = placex - (minX / temprat);
+            placey = placey - (minY / temprat);
 
 
 
@@ -630,8 +611,7 @@ namespace FENBENOR
             p3.DashCap = System.Drawing.Drawing2D.DashCap.Round;
 
 
-            Graphics gtmep = Graphics.FromImage(bmp1);
-            GraphicsPath gp = new GraphicsPath();
+            Graphics graphics = Graphics.FromImage(bmp1);
 
 
             float lastx = 0;
@@ -646,16 +626,16 @@ namespace FENBENOR
                 // skipped and break no chain, since lastx and lasty keep the last drawn hole.
                 if (holdlinewidth <= drillpoints[i].radius)
                 {
-                    gtmep.FillEllipse(brush, placex + ((float)(drillpoints[i].X / temprat)) - ((drillpoints[i].radius) / temprat), placey + (float)(drillpoints[i].Y / temprat) - (float)(drillpoints[i].radius / temprat), drillpoints[i].radius * 2 / temprat, drillpoints[i].radius * 2 / temprat);
-                    gtmep.DrawEllipse(p4, placex + ((float)(drillpoints[i].X / temprat)) - ((drillpoints[i].radius) / temprat) + (linewidth / 2), placey + (float)(drillpoints[i].Y / temprat) - (float)(drillpoints[i].radius / temprat) + (linewidth / 2), drillpoints[i].radius * 2 / temprat - ((linewidth)), drillpoints[i].radius * 2 / temprat - ((linewidth)));
+                    graphics.FillEllipse(brush, placex + (drillpoints[i].X / temprat) - ((drillpoints[i].radius) / temprat), placey + drillpoints[i].Y / temprat - drillpoints[i].radius / temprat, drillpoints[i].radius * 2 / temprat, drillpoints[i].radius * 2 / temprat);
+                    graphics.DrawEllipse(p4, placex + (drillpoints[i].X / temprat) - ((drillpoints[i].radius) / temprat) + (linewidth / 2), placey + drillpoints[i].Y / temprat - drillpoints[i].radius / temprat + (linewidth / 2), drillpoints[i].radius * 2 / temprat - ((linewidth)), drillpoints[i].radius * 2 / temprat - ((linewidth)));
                     if (st)
                     {
 
-                        gtmep.DrawLine(p3, lastx, lasty, placex + ((float)(drillpoints[i].X / temprat)) - ((drillpoints[i].radius) / temprat) + (linewidth / 2), placey + ((float)(drillpoints[i].Y / temprat)));
+                        graphics.DrawLine(p3, lastx, lasty, placex + (drillpoints[i].X / temprat) - ((drillpoints[i].radius) / temprat) + (linewidth / 2), placey + (drillpoints[i].Y / temprat));
                     }
                     // The next link starts from the left edge of this hole, inset by half the pen.
-                    lastx = placex + ((float)(drillpoints[i].X / temprat)) - ((drillpoints[i].radius) / temprat) + (linewidth / 2);
-                    lasty = placey + ((float)(drillpoints[i].Y / temprat));
+                    lastx = placex + (drillpoints[i].X / temprat) - ((drillpoints[i].radius) / temprat) + (linewidth / 2);
+                    lasty = placey + (drillpoints[i].Y / temprat);
                     st = true;
                 }
             }
