@@ -2,7 +2,6 @@ Imports System.IO
 
 Public Class PluginForm
     Public Shared inifile As String
-    Public Property CurrentThread As Object
 
     ''' <summary>
     ''' Settings are saved first, so the ini holds the values this run was generated with.
@@ -17,11 +16,11 @@ Public Class PluginForm
     ''' This is wired to Click, not ValueChanged, so clicking the box selects the text and reloads
     ''' with the current spacing.
     ''' </summary>
-    Private Sub Vpcx_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsx.Click
+    Private Sub Vpsx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsx.Click
         Vpsx.Select(0, Vpsx.Value.ToString.Length)  'SELECT VALUE of TEXT in box
         UCCNCplugin.OpenFile()
     End Sub
-    Private Sub Vpcy_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsy.Click
+    Private Sub Vpsy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Vpsy.Click
         Vpsy.Select(0, Vpsy.Value.ToString.Length)  'SELECT VALUE of TEXT in box
         UCCNCplugin.OpenFile()
     End Sub
@@ -44,7 +43,7 @@ Public Class PluginForm
     ''' Besides suppressing the beep, Enter reloads so a typed X spacing takes effect without
     ''' leaving the box.
     ''' </summary>
-    Private Sub Vpsx_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsx.KeyDown
+    Private Sub Vpsx_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsx.KeyDown
         'This code is used to prevent a 'beep' sound when pressing the enter key.
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
@@ -55,38 +54,38 @@ Public Class PluginForm
     ''' Besides suppressing the beep, Enter reloads so a typed Y spacing takes effect without
     ''' leaving the box.
     ''' </summary>
-    Private Sub Vpsy_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsy.KeyDown
+    Private Sub Vpsy_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpsy.KeyDown
         'This code is used to prevent a 'beep' sound when pressing the enter key.
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
             UCCNCplugin.OpenFile()
         End If
     End Sub
-    Private Sub Vtzh_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vtzh.KeyDown
+    Private Sub Vtzh_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vtzh.KeyDown
         'This code is used to prevent a 'beep' sound when pressing the enter key.
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
         End If
     End Sub
-    Private Sub Vpc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpc.KeyDown
+    Private Sub Vpc_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpc.KeyDown
         'This code is used to prevent a 'beep' sound when pressing the enter key.
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
         End If
     End Sub
-    Private Sub Vpd_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpd.KeyDown
+    Private Sub Vpd_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vpd.KeyDown
         'This code is used to prevent a 'beep' sound when pressing the enter key.
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
         End If
     End Sub
-    Private Sub Vsl_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vsl.KeyDown
+    Private Sub Vsl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vsl.KeyDown
         'This code is used to prevent a 'beep' sound when pressing the enter key.
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
         End If
     End Sub
-    Private Sub Vzfeed_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vzfeed.KeyDown
+    Private Sub Vzfeed_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vzfeed.KeyDown
         'This code is used to prevent a 'beep' sound when pressing the enter key.
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
@@ -232,15 +231,13 @@ Public Class PluginForm
     End Sub
 
     Private Sub PictureBox1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PictureBox1.DragDrop
-        Dim tmp As String
         ' Every dropped file is handled in drop order, so the title ends up showing the last one
         ' loaded.
         For Each file As String In CType(e.Data.GetData(DataFormats.FileDrop), String())
-            tmp = file
             ' Files ending in .ACA are skipped.
-            If (Strings.Right(tmp, 4) <> ".ACA") Then
+            If (Strings.Right(file, 4) <> ".ACA") Then
                 Me.Text = "EvteZa - " & file
-                UCCNCplugin.UC.Loadfile(Trim(tmp))
+                UCCNCplugin.UC.Loadfile(Trim(file))
                 UCCNCplugin.actief = True
                 UCCNCplugin.enablecontrol()
             End If

@@ -676,16 +676,15 @@ weg:
         sw.WriteLine(myform.TextBox2.Text)
         myform.TextBox3.Text = myform.TextBox2.Text
 
-        Dim arr() As String
-        Dim jj, kk As Int32
+        Dim jj As Int32
         Dim xx1 As Single = 0, yy1 As Single = 0
         Dim xx2 As Single = 0, yy2 As Single = 0
-        Dim zz1, zz2 As Single
+        Dim zz1 As Single
         Dim ff1 As Single
         Dim ggg As Single
         Dim l1, l2, l3 As Single
-        Dim sinr, cosr As Single
-        Dim xabs, yabs As Single
+        Dim cosr As Single
+        Dim xabs As Single
         Dim xnew, ynew As Single
         Dim delti, xav, yav As Single
 
@@ -734,8 +733,6 @@ weg:
 
             Dim words As String()
             Dim gg As Single
-            Dim xcc As Single
-            Dim ycc As Single
             Dim uu As Int32
 
             uu = 0
