@@ -1,13 +1,8 @@
-#region
-
 using System;
 using System.Diagnostics;
-using System.Runtime.CompilerServices;
 using System.Threading;
 using System.Windows.Forms;
 using Plugininterface;
-
-#endregion
 
 namespace Plugins
 {
