@@ -11,7 +11,7 @@ namespace Plugins
     /// <summary>
     /// Settings form. It keeps its own references to the plugin and to the plugin's Entry.
     /// </summary>
-    public unsafe class ConfigForm : Form
+    public class ConfigForm : Form
     {
         Entry UC;
         UCCNCplugin Pluginmain;

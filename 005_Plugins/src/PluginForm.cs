@@ -7,7 +7,7 @@ namespace Plugins
     /// Shows the stored position, the status and the lift and return lamps, and holds the machine
     /// Z to lift to, which is saved to the profile whenever the user changes it.
     /// </summary>
-    public unsafe partial class PluginForm : Form
+    public partial class PluginForm : Form
     {
         private UCCNCplugin Pluginmain;
 

@@ -12,7 +12,7 @@ namespace Plugins
     /// Entry class for the host, which calls the *_event methods. When a button jog is stopped it
     /// stores the axis positions and lifts Z. On cycle start it goes back to them.
     /// </summary>
-    public unsafe class UCCNCplugin
+    public class UCCNCplugin
     {
         public Entry UC;
         PluginForm myform;
@@ -88,10 +88,10 @@ namespace Plugins
 
             try
             {
-                myform.ZplungeTextbox.Text = Convert.ToString(Convert.ToDouble(settingstring)); ;
+                myform.ZplungeTextbox.Text = Convert.ToString(Convert.ToDouble(settingstring));
 
             }
-            catch (Exception e)
+            catch (Exception)
             {
 
             }
@@ -117,7 +117,7 @@ namespace Plugins
             {
                 myform.Close();
             }
-            catch (Exception e) { }
+            catch (Exception) { }
         }
 
         public void Loop_event()
@@ -152,7 +152,7 @@ namespace Plugins
                 }
 
 
-            }catch(Exception e)
+            }catch(Exception)
             {
 
             }
@@ -203,9 +203,9 @@ namespace Plugins
                         if(movingbybuttons)
                         {
                             // The wait for motion to end runs off the button callback's thread.
-                            Thread t5 = new Thread(new ThreadStart(Stopthread));
-                            t5.IsBackground = true;
-                            t5.Start();
+                            Thread thread = new Thread(new ThreadStart(Stopthread));
+                            thread.IsBackground = true;
+                            thread.Start();
                         }
                     }
                 }
@@ -263,7 +263,7 @@ namespace Plugins
                     myform.pictureBox1.BackColor = Color.Red;
                 });
             }
-            catch (Exception e) { }
+            catch (Exception) { }
             movingtotop = true;
 
             // -2 is also the fallback when the textbox does not hold a number.
@@ -272,7 +272,7 @@ namespace Plugins
             {
                 Zplungeval = Convert.ToDouble(myform.ZplungeTextbox.Text);
             }
-            catch (Exception e)
+            catch (Exception)
             {
                 Zplungeval = -2;
             }
@@ -285,7 +285,7 @@ namespace Plugins
               {
                   myform.Invoke((MethodInvoker)delegate { myform.pictureBox1.BackColor = Color.Black; });
               }
-              catch (Exception e) { }
+              catch (Exception) { }
             movingtotop = false;
       
             stopping = false;
