@@ -259,7 +259,7 @@ namespace Plugins
             {
                 if (myform != null)
                     if (!myform.IsDisposed)
-                        myform.label4.Text = ex.Message.ToString();
+                        myform.label4.Text = ex.Message;
             }
 
             loopworking = false;
