@@ -1,14 +1,9 @@
-#region
-
 using System;
 using System.ComponentModel;
 using System.Drawing;
-using System.Runtime.CompilerServices;
 using System.Threading;
 using System.Windows.Forms;
 using Plugininterface;
-
-#endregion
 
 namespace Plugins
 {
