@@ -730,9 +730,9 @@ namespace DXFImporter
             int fstyle = 0;
 
             if (ts.Isitalic)
-                fstyle += 2;
+                fstyle += (int)FontStyle.Italic;
             if (ts.Isbold)
-                fstyle += 1;
+                fstyle += (int)FontStyle.Bold;
             if (ts.Isnewline)
                 etextheight = 0;
 
