@@ -13,7 +13,7 @@ namespace Plugins
     {
 
         //*********************
-        // UCR2000.dll Function
+        // UCR200.dll functions
         [DllImport("UCR200.dll")]
         public static extern int UCR200Settings(int LEDTime, int LCDTime, int LCDBrightness, int RFCh, int Region);
 
